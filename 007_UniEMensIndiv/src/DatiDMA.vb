@@ -1,0 +1,4 @@
+Public Class DatiDMA
+    Public Property RicostruzioneCarriera As String
+    Public Property ArrayOfAzienda As Azienda()
+End Class
