@@ -607,6 +607,19 @@ namespace PlainLogger {
         }
 
         /// <summary>
+        /// Permette di scrivere un messaggio composto da un formato e dai suoi argomenti (String.Format).
+        /// </summary>
+        public static bool Log(LOG_LEVEL lvl, string format, params object[] args) {
+            try {
+                return InternalLog(lvl, string.Format(format, args), false);
+            }
+            catch(Exception e) {
+                LastChanceLogging(e.ToString());
+            }
+            return false;
+        }
+
+        /// <summary>
         /// Permette di scrivere un int con un livello custom. Sono oggetto di verifiche le stringhe di formattazione...
         /// </summary>
         /// <param name="lvl">Livello del messaggio</param>
