@@ -155,6 +155,21 @@ namespace PlainLogger {
         }
 
         /// <summary>
+        /// Restituisce in names i nomi dei file contenuti nell'archivio zipPath, nell'ordine in cui vi compaiono
+        /// </summary>
+        /// <param name="zipPath">File zippato di origine</param>
+        /// <param name="names">Nomi delle voci dell'archivio</param>
+        public static void ZipContents(string zipPath, ref System.Collections.Specialized.StringCollection names) {
+            names = new System.Collections.Specialized.StringCollection();
+            using (ICSharpCode.SharpZipLib.Zip.ZipFile zf = new ICSharpCode.SharpZipLib.Zip.ZipFile(zipPath)) {
+                foreach (ZipEntry entry in zf) {
+                    if (entry.IsFile)
+                        names.Add(entry.Name);
+                }
+            }
+        }
+
+        /// <summary>
         /// Estrae il file compresso sourceStream e restituisce la lista degli stream
         /// </summary>
         /// <param name="sourceStream">File zippato di origine</param>

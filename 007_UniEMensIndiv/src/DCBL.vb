@@ -26,7 +26,7 @@ Public Class DCBL
 
         msg = ConfigurationManager.AppSettings.Get("DC_ErrMsg")
         MsgBox(msg, MsgBoxStyle.Critical)
-        Log(LOG_LEVEL.ERROR, msg)
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.ERROR, msg)
 
         IO.File.WriteAllText("restart.dat", _
             String.Format("<restartdata><userFileName>{0}</userFileName><isTestRun>{1}</isTestRun></restartdata>", _
@@ -42,7 +42,7 @@ Public Class DCBL
     Friend Shared Function VerificaIntegritaControlli( _
     ByVal isEmens As Boolean, _
     ByVal checkPointID As DC_Checkpoints) As Boolean
-        Log(LOG_LEVEL.DEBUG, "***TEST*TEST*TEST*** VerificaIntegritaControlli non eseguito! ***TEST*TEST*TEST***")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, "***TEST*TEST*TEST*** VerificaIntegritaControlli non eseguito! ***TEST*TEST*TEST***")
         Return True
     End Function
 
@@ -52,7 +52,7 @@ Public Class DCBL
         Dim retVal As String
         Dim xmlDoc As XmlDocument
 
-        Log(LOG_LEVEL.DEBUG, String.Format( _
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format( _
             "Inizio metodo -- isEmens: {0} xmlFilePath: {1}", _
             isEmens, xmlFilePath))
 
@@ -67,17 +67,17 @@ Public Class DCBL
 
 
         Catch ex As XmlException
-            Log(LOG_LEVEL.ERROR, ex)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERROR, ex)
             Throw ex
         Catch ex As Exception
-            Log(LOG_LEVEL.ERROR, ex)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERROR, ex)
             Throw New Exception("Impossibile estrarre CFPersonaMittente dal flusso" & _
                                 IIf(isEmens, " EMens", " UniEMens"), ex)
         Finally
             xmlDoc = Nothing
         End Try
 
-        Log(LOG_LEVEL.DEBUG, String.Format( _
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format( _
             "Fine metodo -- isEmens: {0} xmlFilePath: {1}", _
             isEmens, xmlFilePath))
 
@@ -106,7 +106,7 @@ Public Class DCBL
         Dim pr As IWebProxy
         Dim exx As System.Exception
 
-        Log(LOG_LEVEL.DEBUG, String.Format( _
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format( _
             "Inizio metodo -- CheckPoint: {0} Collezione: {1} File indice: {2}", _
             checkPointID, collezione, indexFileLocalCompletePath))
 
@@ -147,12 +147,12 @@ Public Class DCBL
                             normalClient.ClientCredentials.ClientCertificate.Certificate = rc.Response()
 
                             ' Effettua la chiamata
-                            Log(LOG_LEVEL.DEBUG, String.Format( _
+                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format( _
                                 "Chiamata #{0} a IntegritaControlli per Collezione ""{1}"", Versione ""{2}""", _
                                 totCalls, collezione, version))
 
                             resp = normalClient.IntegritaControlli(req)
-                            Log(LOG_LEVEL.DEBUG, "Chiamata a IntegritaControlli effettuata")
+                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, "Chiamata a IntegritaControlli effettuata")
 
                         Finally
                             If normalClient IsNot Nothing Then
@@ -165,7 +165,7 @@ Public Class DCBL
                         End If
 
                     Catch ex As System.ServiceModel.CommunicationException
-                        Log(LOG_LEVEL.ERROR, ex)
+                        PlainLogger.PlainLogger.Log(LOG_LEVEL.ERROR, ex)
                         'INIZIO AGGIUNTA PER GESTIONE FALLIMENTO DA BYPASS PROXY
                         'ATTENZIONE NON MODIFICARE LA PARTE GIA' IMPORTATA
                         If totCalls = maxCalls Then
@@ -178,25 +178,25 @@ Public Class DCBL
                                 Try
                                     pr = WebRequest.DefaultWebProxy
                                     Try
-                                        Log(LOG_LEVEL.DEBUG, "Impostazione proxy di default")
+                                        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, "Impostazione proxy di default")
                                         WebRequest.DefaultWebProxy = New WebProxy()
 
                                         ' Inserisci il certificato per i messaggi in uscita
                                         bypassProxyClient.ClientCredentials.ClientCertificate.Certificate = rc.Response()
 
                                         ' Effettua la chiamata
-                                        Log(LOG_LEVEL.DEBUG, String.Format( _
+                                        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format( _
                                             "Chiamata #{0} a IntegritaControlli per Collezione ""{1}"", Versione ""{2}""", _
                                             totInException, collezione, version))
                                         resp = bypassProxyClient.IntegritaControlli(req)
-                                        Log(LOG_LEVEL.DEBUG, "Chiamata a IntegritaControlli effettuata")
+                                        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, "Chiamata a IntegritaControlli effettuata")
                                         If (Not resp Is Nothing) Or (resp Is Nothing And totInException = maxCalls) Then
                                             bypassProxy = False
                                         End If
                                     Catch exx
-                                        Log(LOG_LEVEL.ERROR, exx)
+                                        PlainLogger.PlainLogger.Log(LOG_LEVEL.ERROR, exx)
                                     Finally
-                                        Log(LOG_LEVEL.DEBUG, "Ripristino proxy precedente")
+                                        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, "Ripristino proxy precedente")
                                         WebRequest.DefaultWebProxy = pr
                                     End Try
                                 Finally
@@ -211,7 +211,7 @@ Public Class DCBL
                         End If
                         'FINE AGGIUNTA PER GESTIONE FALLIMENTO DA BYPASS PROXY
                     Catch ex As Exception
-                        Log(LOG_LEVEL.ERROR, ex)
+                        PlainLogger.PlainLogger.Log(LOG_LEVEL.ERROR, ex)
                         If totCalls = maxCalls Then
                             Throw New Exception(Date.Now.ToString("yyyyMMdd-HHmmss.fff") & "/" & _
                                                 New StackFrame().GetMethod().Name & " -- " & ex.Message, ex)
@@ -219,31 +219,31 @@ Public Class DCBL
                     End Try
 
                     If (stillGoingUp And totCalls < maxCalls) Then
-                        Log(LOG_LEVEL.DEBUG, "Attesa di 3 secondi prima del prossimo tentativo")
+                        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, "Attesa di 3 secondi prima del prossimo tentativo")
                         Thread.Sleep(3000)
                     End If
                 End While
                 totCallsInWCFComm = IIf(totInException > 0, totInException, totCalls)
-                Log(LOG_LEVEL.DEBUG, String.Format("Fine metodo (totcRetry={0})", totCallsInWCFComm))
+                PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format("Fine metodo (totcRetry={0})", totCallsInWCFComm))
                 If resp.ErrorCode = 0 Then
-                    Log(LOG_LEVEL.DEBUG, String.Format("Integrità Controlli ({0} versione {1}) verificata", collezione, version))
+                    PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format("Integrità Controlli ({0} versione {1}) verificata", collezione, version))
                     _cache.CFPersonaMittente = cf
                     _cache.SaveCollection(collezione, req, resp)
                     retVal = True
                 Else
-                    Log(LOG_LEVEL.ERROR, String.Format("Integrità Controlli ({0} versione {1}) NON verificata -- {2}", collezione, version, resp.ErrorDescription))
+                    PlainLogger.PlainLogger.Log(LOG_LEVEL.ERROR, String.Format("Integrità Controlli ({0} versione {1}) NON verificata -- {2}", collezione, version, resp.ErrorDescription))
                     retVal = False
                 End If
 
             Catch exc1 As System.Exception
-                Log(LOG_LEVEL.ERROR, exc1)
+                PlainLogger.PlainLogger.Log(LOG_LEVEL.ERROR, exc1)
                 retVal = False
                 Err.Raise(Err.Number, Err.Source, Err.Description)
             Finally
             End Try
 
         End If
-        Log(LOG_LEVEL.DEBUG, String.Format( _
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format( _
             "Fine metodo -- CheckPoint: {0} Collezione: {1}", _
             checkPointID, collezione))
 
@@ -265,7 +265,7 @@ Public Class DCBL
         Dim retVal As Boolean
 
         retVal = False
-        Log(LOG_LEVEL.DEBUG, String.Format( _
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format( _
             "Inizio metodo -- collectionVersion: {0} collectionBasePath: {1} indexFileLocalCompletePath: {2}", _
             collectionVersion, collectionBasePath, indexFileLocalCompletePath))
         Try
@@ -310,7 +310,7 @@ Public Class DCBL
         Catch ex As Exception
             Throw ex
         Finally
-            Log(LOG_LEVEL.DEBUG, String.Format( _
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format( _
                 "Fine metodo -- collectionVersion: {0} collectionBasePath: {1} indexFileLocalCompletePath: {2}", _
                 collectionVersion, collectionBasePath, indexFileLocalCompletePath))
         End Try
@@ -324,7 +324,7 @@ Public Class DCBL
 
         Dim xppath As XPath.XPathExpression
         Dim xpnItr As XPath.XPathNodeIterator
-        Log(LOG_LEVEL.DEBUG, String.Format( _
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format( _
             "Inizio metodo -- collectionBasePath: {0} fileExtension: {1}", _
             collectionBasePath, fileExtension))
         Try
@@ -354,7 +354,7 @@ Public Class DCBL
             'NON deve essere gestita una eccezzione non visualizzabile dalla collection
             Throw ex
         Finally
-            Log(LOG_LEVEL.DEBUG, String.Format( _
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format( _
                 "Fine metodo -- collectionBasePath: {0} fileExtension: {1}", _
                 collectionBasePath, fileExtension))
         End Try
@@ -396,7 +396,7 @@ Public Class DCBL
     Friend Shared Function CheckPointEnabled(ByVal checkPointID As DC_Checkpoints)
         Dim retVal As Boolean = False
 
-        Log(LOG_LEVEL.DEBUG, String.Format("Inizio metodo -- checkPointID: {0}", checkPointID))
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format("Inizio metodo -- checkPointID: {0}", checkPointID))
 
         If _cache.Checkpoints IsNot Nothing Then
             Select Case checkPointID
@@ -410,11 +410,11 @@ Public Class DCBL
                     retVal = (0 = String.Compare("1", _cache.Checkpoints.Substring(2, 1)))
             End Select
         Else
-            Log(LOG_LEVEL.DEBUG, String.Format("La verifica integrità controlli appare disabilitata centralmente, " & _
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format("La verifica integrità controlli appare disabilitata centralmente, " & _
                                                 "nessun checkpoint è attivo."))
         End If
 
-        Log(LOG_LEVEL.DEBUG, String.Format("Fine metodo -- checkPointID: {0}", checkPointID))
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, String.Format("Fine metodo -- checkPointID: {0}", checkPointID))
 
         Return retVal
     End Function
@@ -426,7 +426,7 @@ Public Class DCBL
         ByVal collezione As String, _
         ByVal collectionBasePath As String, _
         ByVal indexFileLocalCompletePath As String) As Boolean
-        Log(LOG_LEVEL.DEBUG, "***TEST*TEST*TEST*** VerificaIntegritaControlliCache non eseguito! ***TEST*TEST*TEST***")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, "***TEST*TEST*TEST*** VerificaIntegritaControlliCache non eseguito! ***TEST*TEST*TEST***")
         Return True
     End Function
 #End Region

@@ -20,7 +20,7 @@ Public Class GestConn
 
     Public Function Display(ByVal NomeFile As String, Optional ByVal DaUtility As Boolean = False) As Boolean
 
-        Log(LOG_LEVEL.INFO, String.Format("Inizio metodo (DaUtility={0})", DaUtility))
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, String.Format("Inizio metodo (DaUtility={0})", DaUtility))
 
         m_bDaUtility = DaUtility
 
@@ -118,7 +118,7 @@ Public Class GestConn
             End If
         End If
         ShowDialog()
-        Log(LOG_LEVEL.INFO, "Fine metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Fine metodo")
     End Function
     Private Function ImpostaOk() As Boolean
         Dim bOk As Boolean = True
@@ -149,7 +149,7 @@ Public Class GestConn
     ''' </summary>
     Private Function SalvaFile() As Boolean
 
-        Log(LOG_LEVEL.INFO, String.Format("Inizio metodo"))
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, String.Format("Inizio metodo"))
 
         Dim bOk As Boolean = False
         Try
@@ -180,7 +180,7 @@ Public Class GestConn
             elXml.Save(m_nomeFileConn)
             bOk = True
         Catch e As Exception
-            Log(LOG_LEVEL.ERR, e)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, e)
             m_UserName = ""
             m_Domain = ""
             m_NomeServer = ""
@@ -192,7 +192,7 @@ Public Class GestConn
             Err.Raise(Err.Number, "GestConn:SalvaFile-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         End Try
 
-        Log(LOG_LEVEL.INFO, "Fine metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Fine metodo")
 
         Return bOk
 
@@ -205,7 +205,7 @@ Public Class GestConn
     End Sub
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
 
-        Log(LOG_LEVEL.INFO, String.Format("Inizio metodo"))
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, String.Format("Inizio metodo"))
 
         Dim bOK As Boolean = True
         ' Outside the utility, user and password must both be filled or both be empty.
@@ -237,7 +237,7 @@ Public Class GestConn
             ' Disposing the form ends the ShowDialog call in Display.
             Dispose()
         End If
-        Log(LOG_LEVEL.INFO, "Fine metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Fine metodo")
 
     End Sub
     Private Sub btnRipristina_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRipristina.Click

@@ -23,7 +23,7 @@ Partial Public Class GestUniEMensIndiv
 
     Private Function RicevutaOK(ByVal fileXslt As String, ByVal daValidare As Boolean) As Boolean
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo (fileXslt={fileXslt}, daValidare={daValidare})")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo (fileXslt={fileXslt}, daValidare={daValidare})")
 
         Dim main_Writer As XmlWriter
         Dim fileXMLpath As String
@@ -78,7 +78,7 @@ Partial Public Class GestUniEMensIndiv
                 main_Writer = XmlWriter.Create(fileOutRicOk, xws)
             End If
 
-            PlainLogger.Log(LOG_LEVEL.TRACE, $"IN={IIf(fileXslt = File_XSLTLocalRicevutaOKPath, File_UNIEMENSInputFilePath, fileXMLpath)} TRANS={fileXslt} OUT={IIf(fileXslt = File_XSLTLocalRicevutaOKPath, fileXMLpath, fileOutRicOk)}")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"IN={IIf(fileXslt = File_XSLTLocalRicevutaOKPath, File_UNIEMENSInputFilePath, fileXMLpath)} TRANS={fileXslt} OUT={IIf(fileXslt = File_XSLTLocalRicevutaOKPath, fileXMLpath, fileOutRicOk)}")
             m_TR = New Validatore.New2005.Transform(fileXslt)
 
             If Not IsNothing(m_TR) Then
@@ -102,7 +102,7 @@ Partial Public Class GestUniEMensIndiv
             End If
 
         Catch ex As Exception
-            PlainLogger.Log(LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
             RicevutaOK = False
             ErrorHandler.Handler.Raise(True, Err.Number, "RicevutaOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         Finally
@@ -110,12 +110,12 @@ Partial Public Class GestUniEMensIndiv
             If m_TR IsNot Nothing Then m_TR.Dispose()
         End Try
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
     End Function
 
     Private Sub SbinatoreOK(ByVal fileXslt As String, ByVal fileXml As String)
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo")
 
         Dim main_Writer As XmlWriter
 
@@ -145,13 +145,13 @@ Partial Public Class GestUniEMensIndiv
             End If
 
         Catch ex As Exception
-            PlainLogger.Log(LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
             ErrorHandler.Handler.Raise(True, Err.Number, "SbinatoreOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         Finally
             If m_TR IsNot Nothing Then m_TR.Dispose()
         End Try
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
 
     End Sub
 
@@ -160,7 +160,7 @@ Partial Public Class GestUniEMensIndiv
     ''' </summary>
     Private Function ValidaOK(ByVal fileXSD As String, ByVal myFileDaValidare As String, ByVal esito As Boolean, Optional ByVal targetNameSpace As String = "") As Boolean
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo: IN={myFileDaValidare} XSD={fileXSD} OUT={File_LOGPath}")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo: IN={myFileDaValidare} XSD={fileXSD} OUT={File_LOGPath}")
         Dim xlWrt As XmlTextWriter
 
         Try
@@ -180,7 +180,7 @@ Partial Public Class GestUniEMensIndiv
 
             xlWrt.Flush()
         Catch ex As Exception
-            PlainLogger.Log(LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
             esito = False
             ErrorHandler.Handler.Raise(True, Err.Number, "ValidaOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
 
@@ -195,7 +195,7 @@ Partial Public Class GestUniEMensIndiv
 
         End Try
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
         Return esito
     End Function
 
@@ -217,22 +217,22 @@ Partial Public Class GestUniEMensIndiv
                 ' namespace.
                 Dim rilevatoEMens As Boolean = Not (xdoc.Element("DenunceRetributiveMensili") Is Nothing)
                 If rilevatoEMens Then
-                    PlainLogger.Log(LOG_LEVEL.TRACE, "*****************************")
-                    PlainLogger.Log(LOG_LEVEL.TRACE, "*** Rilevato flusso EMens ***")
-                    PlainLogger.Log(LOG_LEVEL.TRACE, "*****************************")
+                    PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, "*****************************")
+                    PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, "*** Rilevato flusso EMens ***")
+                    PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, "*****************************")
                     ' ExtractEMensVersions throws if the index file lacks either version node.
                     ' The Catch below then returns False, so the flow is handled as UniEMens.
                     ExtractEMensVersions(File_IndexEMensPath)
                 End If
                 Return rilevatoEMens
             Catch ex As Exception
-                PlainLogger.Log(LOG_LEVEL.ERR, ex)
+                PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
                 Return False
             End Try
         Else
-            PlainLogger.Log(LOG_LEVEL.WARN, "*******************************************")
-            PlainLogger.Log(LOG_LEVEL.WARN, "*** L'integrazione EMens è disabilitata ***")
-            PlainLogger.Log(LOG_LEVEL.WARN, "*******************************************")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.WARN, "*******************************************")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.WARN, "*** L'integrazione EMens è disabilitata ***")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.WARN, "*******************************************")
             Return False
         End If
     End Function
@@ -245,7 +245,7 @@ Partial Public Class GestUniEMensIndiv
         Dim objXML As XmlDocument
         Dim reser As Boolean = False
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo (xmlFileName={xmlFileName})")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo (xmlFileName={xmlFileName})")
 
         objXML = New Xml.XmlDocument
         objXML.XmlResolver = Nothing
@@ -257,13 +257,13 @@ Partial Public Class GestUniEMensIndiv
             m_VersProt = objXML.SelectSingleNode("/Dati/Versione/VersProt").InnerText
             m_VersCtrl = objXML.SelectSingleNode("/Dati/Versione/VersCtrl").InnerText
         Catch ex As Exception
-            PlainLogger.Log(LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
             Throw New Exception("Errore nel recupero delle versioni correnti dai dati INPS", ex)
         Finally
             objXML = Nothing
         End Try
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo (xmlFileName={xmlFileName})")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo (xmlFileName={xmlFileName})")
 
         Return reser
     End Function
@@ -276,7 +276,7 @@ Partial Public Class GestUniEMensIndiv
     ''' </summary>
     Private Sub Elaborazione(ByVal FaseEsecutiva As FaseEsecutivaEnum)
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo (FaseEsecutiva={FaseEsecutiva})")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo (FaseEsecutiva={FaseEsecutiva})")
 
         Windows.Forms.Cursor.Current = Cursors.WaitCursor
         btnContinua.Enabled = False
@@ -425,7 +425,7 @@ Partial Public Class GestUniEMensIndiv
                     End If
             End Select
         Catch ex As Exception
-            PlainLogger.Log(LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
             Windows.Forms.Cursor.Current = Cursors.Default
             ErrorHandler.Handler.RaisedError = True
             ' The error source is appended only when f_Valida_KO_VersioneDiProva is False.
@@ -438,7 +438,7 @@ Partial Public Class GestUniEMensIndiv
             End Select
         End Try
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
     End Sub
 
     ''' <summary>
@@ -470,7 +470,7 @@ Partial Public Class GestUniEMensIndiv
     Private Function SchemaOK() As Boolean
         Dim res As Boolean = False
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo")
 
         ' VERIFICO PATCH ESEGUITE
         Dim esito As Boolean = False
@@ -520,7 +520,7 @@ Partial Public Class GestUniEMensIndiv
         End If
 
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
         Return res
     End Function
 
@@ -539,7 +539,7 @@ Partial Public Class GestUniEMensIndiv
         Dim xsltFilename As String = IIf(m_IsEMens, File_XSLTEmensOutErrors, File_XSLTUniemensOutErrors)
         Dim outputFilename As String = IIf(m_IsEMens, File_RicevutaOKWithErrorsEMensPath, File_RicevutaOKWithErrorsPath)
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo: IN={inputFileName} TRANS={xsltFilename} OUT={outputFilename}")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo: IN={inputFileName} TRANS={xsltFilename} OUT={outputFilename}")
 
         Try
 
@@ -568,12 +568,12 @@ Partial Public Class GestUniEMensIndiv
             End Using
 
         Catch ex As Exception
-            PlainLogger.Log(LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
             IncorporaErroriSchemaOUT = False
         End Try
 
         Me.Refresh()
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
     End Function
 
     Private Function InserisciNamespaceVersProt() As Boolean
@@ -582,7 +582,7 @@ Partial Public Class GestUniEMensIndiv
         Dim xsltFilename As String = IIf(m_IsEMens, File_XSLTAggiuntaNamespaceEmens, File_XSLTAggiuntaNamespace)
         Dim outputFilename As String = File_SbinatoreConNamespaceOKPath
 
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo: IN={inputFileName} TRANS={xsltFilename} OUT={outputFilename}")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo: IN={inputFileName} TRANS={xsltFilename} OUT={outputFilename}")
 
         Try
             Dim xws As New XmlWriterSettings()
@@ -607,11 +607,11 @@ Partial Public Class GestUniEMensIndiv
                 End Using
             End Using
         Catch ex As Exception
-            PlainLogger.Log(LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
             InserisciNamespaceVersProt = False
         End Try
 
         Me.Refresh()
-        PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Fine metodo")
     End Function
 End Class

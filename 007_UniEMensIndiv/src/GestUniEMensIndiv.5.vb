@@ -20,7 +20,7 @@ Partial Public Class GestUniEMensIndiv
     ''' disposed on every path.
     ''' </summary>
     Private Function ImpostaTCTL() As Boolean
-        Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Inizio metodo: IN={0} TRANS={1} OUT={2}", FilesManager.File_UNIEMENSInputFilePath, FilesManager.File_XSLTTCTLPath, FilesManager.File_TCTLPath))
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Inizio metodo: IN={0} TRANS={1} OUT={2}", FilesManager.File_UNIEMENSInputFilePath, FilesManager.File_XSLTTCTLPath, FilesManager.File_TCTLPath))
 
         Dim TW As XmlWriter
         Dim TXS As XmlWriterSettings = New XmlWriterSettings
@@ -49,7 +49,7 @@ Partial Public Class GestUniEMensIndiv
             End If
 
         Catch ex As Exception
-            Log(PlainLogger.LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERR, ex)
             Err.Clear()
             ImpostaTCTL = False
 
@@ -61,7 +61,7 @@ Partial Public Class GestUniEMensIndiv
 
         Refresh()
 
-        Log(PlainLogger.LOG_LEVEL.DEBUG, "Fine metodo")
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, "Fine metodo")
     End Function
 
     ''' <summary>
@@ -80,16 +80,16 @@ Partial Public Class GestUniEMensIndiv
         ListaPosPA_Oracle_OK = True
         Dim chiamataOracle As Boolean = False
 
-        Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Inizio metodo: inputFilePath={0}", inputFilePath))
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Inizio metodo: inputFilePath={0}", inputFilePath))
 
         Try
             Dim v As ExtServices.VerificaExDMAOracle.VerifierOracleTranslatorBase = ExtServices.VerificaExDMAOracle.VerifierOracleTranslatorBase.Create
             If v.HasListaPosPA(inputFilePath) Then
-                Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Chiamata a DMAServiceOK con inputFilePath={0} e File_DMAResponsePath={1}", inputFilePath, FilesManager.File_DMAResponsePath))
+                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Chiamata a DMAServiceOK con inputFilePath={0} e File_DMAResponsePath={1}", inputFilePath, FilesManager.File_DMAResponsePath))
                 Dim RV As ExtServices.VerificaExDMAOracle.EsitoChiamata = v.DMAServiceOK(inputFilePath, FilesManager.File_DMAResponsePath)
                 ListaPosPA_Oracle_OK = RV.Esito
                 chiamataOracle = RV.ChiamataOracle
-                Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("DMAServiceOK ha tornato {0}", ListaPosPA_Oracle_OK))
+                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("DMAServiceOK ha tornato {0}", ListaPosPA_Oracle_OK))
                 ' The output switches to the service response only when the call succeeded and the
                 ' result reports that Oracle was actually called. Otherwise the next step keeps
                 ' reading the input file.
@@ -103,11 +103,11 @@ Partial Public Class GestUniEMensIndiv
             End If
 
         Catch ex As Exception
-            Log(PlainLogger.LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERR, ex)
             ListaPosPA_Oracle_OK = False
             Call ErrorHandler.Handler.Raise(True, Err.Number, "ListaPosPAOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         End Try
-        Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Fine metodo: outputFilePath={0}", outputFilePath))
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Fine metodo: outputFilePath={0}", outputFilePath))
     End Function
 
     ''' <summary>
@@ -117,13 +117,13 @@ Partial Public Class GestUniEMensIndiv
     ''' </summary>
     Private Function PosizioniSportSpetOK(ByVal inputFilePath As String, ByRef outputFilePath As String) As Boolean
         PosizioniSportSpetOK = True
-        Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Inizio metodo: inputFilePath={0}", inputFilePath))
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Inizio metodo: inputFilePath={0}", inputFilePath))
         Try
             Dim v As ExtServices.CarContrExEnpals.CarContrExEnpalsBase = ExtServices.CarContrExEnpals.CarContrExEnpalsBase.Create()
             If v.HasPosSportSpet(inputFilePath) Then
-                Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Chiamata a EnpalsServiceOK con inputFilePath={0}, File_CCEnpalsPath={1}, File_XSLTUniemensCCEnpalsPath={2}", inputFilePath, FilesManager.File_CCEnpalsPath, FilesManager.File_XSLTUniemensCCEnpalsPath))
+                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Chiamata a EnpalsServiceOK con inputFilePath={0}, File_CCEnpalsPath={1}, File_XSLTUniemensCCEnpalsPath={2}", inputFilePath, FilesManager.File_CCEnpalsPath, FilesManager.File_XSLTUniemensCCEnpalsPath))
                 PosizioniSportSpetOK = v.EnpalsServiceOK(inputFilePath, FilesManager.File_CCEnpalsPath, FilesManager.File_XSLTUniemensCCEnpalsPath)
-                Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("EnpalsServiceOK ha tornato {0}", PosizioniSportSpetOK))
+                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("EnpalsServiceOK ha tornato {0}", PosizioniSportSpetOK))
                 If PosizioniSportSpetOK Then
                     outputFilePath = FilesManager.File_CCEnpalsPath
                 Else
@@ -134,11 +134,11 @@ Partial Public Class GestUniEMensIndiv
             End If
 
         Catch ex As Exception
-            Log(PlainLogger.LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERR, ex)
             PosizioniSportSpetOK = False
             Call ErrorHandler.Handler.Raise(True, Err.Number, "PosizioniSportSpetOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         End Try
-        Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Fine metodo: outputFilePath={0}", outputFilePath))
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Fine metodo: outputFilePath={0}", outputFilePath))
     End Function
 
     ''' <summary>
@@ -148,13 +148,13 @@ Partial Public Class GestUniEMensIndiv
     ''' </summary>
     Private Function CarContrOK(ByVal inputFilePath As String, ByRef outputFilePath As String) As Boolean
         CarContrOK = True
-        Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Inizio metodo: inputFilePath={0}", inputFilePath))
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Inizio metodo: inputFilePath={0}", inputFilePath))
         Try
             Dim v As ExtServices.CarContr2.CarContr2Base = ExtServices.CarContr2.CarContr2Base.Create()
             If v.AssentiCC(inputFilePath) Then
-                Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Chiamata a CarContrOK con inputFilePath={0}, File_CCPath={1}", inputFilePath, FilesManager.File_CCPath))
+                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Chiamata a CarContrOK con inputFilePath={0}, File_CCPath={1}", inputFilePath, FilesManager.File_CCPath))
                 CarContrOK = v.CarContrOK(inputFilePath, FilesManager.File_CCPath)
-                Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("CarContrOK ha tornato {0}", CarContrOK))
+                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("CarContrOK ha tornato {0}", CarContrOK))
                 If CarContrOK Then
                     outputFilePath = FilesManager.File_CCPath
                 Else
@@ -165,11 +165,11 @@ Partial Public Class GestUniEMensIndiv
             End If
 
         Catch ex As Exception
-            Log(PlainLogger.LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERR, ex)
             CarContrOK = False
             Call ErrorHandler.Handler.Raise(True, Err.Number, "CarContrOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         End Try
-        Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Fine metodo: outputFilePath={0}", outputFilePath))
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Fine metodo: outputFilePath={0}", outputFilePath))
     End Function
 
     ''' <summary>
@@ -177,13 +177,13 @@ Partial Public Class GestUniEMensIndiv
     ''' </summary>
     Private Function CarContrEMensOK(ByVal inputFilePath As String, ByRef outputFilePath As String) As Boolean
         CarContrEMensOK = True
-        Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Inizio metodo: inputFilePath={0}", inputFilePath))
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Inizio metodo: inputFilePath={0}", inputFilePath))
         Try
             Dim v As ExtServices.CarContrEMens2.CarContrEMens2Base = ExtServices.CarContrEMens2.CarContrEMens2Base.Create()
             If v.AssentiCC(inputFilePath) Then
-                Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Chiamata a CarContrEMensOK con inputFilePath={0}, File_CCPath={1}", inputFilePath, FilesManager.File_CCPath))
+                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Chiamata a CarContrEMensOK con inputFilePath={0}, File_CCPath={1}", inputFilePath, FilesManager.File_CCPath))
                 CarContrEMensOK = v.CarContrOK(inputFilePath, FilesManager.File_CCPath)
-                Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("CarContrEMensOK ha tornato {0}", CarContrEMensOK))
+                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("CarContrEMensOK ha tornato {0}", CarContrEMensOK))
                 If CarContrEMensOK Then
                     outputFilePath = FilesManager.File_CCPath
                 Else
@@ -194,11 +194,11 @@ Partial Public Class GestUniEMensIndiv
             End If
 
         Catch ex As Exception
-            Log(PlainLogger.LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERR, ex)
             CarContrEMensOK = False
             Call ErrorHandler.Handler.Raise(True, Err.Number, "CarContrEMensOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         End Try
-        Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Fine metodo: outputFilePath={0}", outputFilePath))
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Fine metodo: outputFilePath={0}", outputFilePath))
     End Function
 
     ''' <summary>
@@ -207,13 +207,13 @@ Partial Public Class GestUniEMensIndiv
     ''' </summary>
     Private Function PosizioniDMAGOK(ByRef TimeStampRichiesta As DateTime, ByVal inputFilePath As String, ByRef outputFilePath As String) As Boolean
         PosizioniDMAGOK = True
-        Log(PlainLogger.LOG_LEVEL.DEBUG, "Inizio metodo")
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, "Inizio metodo")
         Try
             Dim v As ExtServices.CarContrDMAG.CarContrDMAGBase = ExtServices.CarContrDMAG.CarContrDMAGBase.Create()
             If v.HasDMAG(inputFilePath) Then
-                Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Chiamata a DMAGServiceOK con inputFilePath={0}, File_CCDMAGPath={1}, File_XSLTUniemensCCDMAGPath={2}", inputFilePath, FilesManager.File_CCDMAGPath, FilesManager.File_XSLTUniemensCCDMAGPath))
+                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Chiamata a DMAGServiceOK con inputFilePath={0}, File_CCDMAGPath={1}, File_XSLTUniemensCCDMAGPath={2}", inputFilePath, FilesManager.File_CCDMAGPath, FilesManager.File_XSLTUniemensCCDMAGPath))
                 PosizioniDMAGOK = v.DMAGServiceOK(TimeStampRichiesta, inputFilePath, FilesManager.File_CCDMAGPath, FilesManager.File_XSLTUniemensCCDMAGPath)
-                Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("DMAGServiceOK ha tornato {0}", PosizioniDMAGOK))
+                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("DMAGServiceOK ha tornato {0}", PosizioniDMAGOK))
                 If PosizioniDMAGOK Then
                     outputFilePath = FilesManager.File_CCDMAGPath
                 Else
@@ -223,12 +223,12 @@ Partial Public Class GestUniEMensIndiv
                 outputFilePath = inputFilePath
             End If
         Catch ex As Exception
-            Log(PlainLogger.LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERR, ex)
             PosizioniDMAGOK = False
             Call ErrorHandler.Handler.Raise(True, Err.Number, "CarContrDMAGOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         End Try
 
-        Log(PlainLogger.LOG_LEVEL.DEBUG, "Fine metodo")
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, "Fine metodo")
     End Function
 
     ''' <summary>
@@ -237,7 +237,7 @@ Partial Public Class GestUniEMensIndiv
     ''' paths.
     ''' </summary>
     Private Function ControlliOK() As Integer
-        Log(PlainLogger.LOG_LEVEL.DEBUG, "Inizio metodo")
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, "Inizio metodo")
         Dim esito As Integer = 0
         Dim tempoElaborazione As DateTime
         Dim maXSLTArgument As XSLTArgument
@@ -267,7 +267,7 @@ Partial Public Class GestUniEMensIndiv
 
             totTC = DateTime.Now
 
-            Log(LOG_LEVEL.DEBUG, String.Format("ControlliOK: INIZIO ({0})", IO.Path.GetFileName(FilesManager.File_CheckControlliEstesiPath)))
+            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("ControlliOK: INIZIO ({0})", IO.Path.GetFileName(FilesManager.File_CheckControlliEstesiPath)))
 
             ' The ProfilazioneControlliEstesi key must exist in the application settings, because
             ' ToString on a missing key throws before any check runs. The key is read again after
@@ -314,9 +314,9 @@ Partial Public Class GestUniEMensIndiv
                 End If
 
             Catch ex As Exception
-                Log(LOG_LEVEL.ERR, ex)
+                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERR, ex)
                 If ex.InnerException IsNot Nothing Then
-                    Log(LOG_LEVEL.ERR, ex.InnerException)
+                    PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERR, ex.InnerException)
                 End If
                 esito = 4
                 Call ErrorHandler.Handler.Raise(True, Err.Number, "ControlliOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
@@ -331,20 +331,20 @@ Partial Public Class GestUniEMensIndiv
                 Dim pathOut As String = CodeProfiler.Prof_End()
                 Dim profData As String = System.IO.File.ReadAllText(pathOut)
 
-                Log(LOG_LEVEL.DEBUG, String.Format("Profile data:{0}{1}", vbCrLf, profData))
+                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Profile data:{0}{1}", vbCrLf, profData))
             Else
-                Log(LOG_LEVEL.DEBUG, "La profilazione Controlli Estesi e' disabilitata da configurazione (chiave: ""ProfilazioneControlliEstesi""): nessun dato riportato")
+                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, "La profilazione Controlli Estesi e' disabilitata da configurazione (chiave: ""ProfilazioneControlliEstesi""): nessun dato riportato")
             End If
 
             GestoreControlliNew.Term()
 
-            Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Controlli Estesi per '{0}' eseguiti in {1} secondi", IO.Path.GetFileName(FilesManager.File_CheckControlliEstesiPath), FormatDoubleTo2Decimals(DateTime.Now.Subtract(totTC).TotalSeconds)))
+            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Controlli Estesi per '{0}' eseguiti in {1} secondi", IO.Path.GetFileName(FilesManager.File_CheckControlliEstesiPath), FormatDoubleTo2Decimals(DateTime.Now.Subtract(totTC).TotalSeconds)))
 
         Else
             DCBL.CriticalExit()
         End If
 
-        Log(PlainLogger.LOG_LEVEL.DEBUG, "Fine metodo")
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, "Fine metodo")
         ControlliOK = esito
     End Function
 
@@ -354,7 +354,7 @@ Partial Public Class GestUniEMensIndiv
     ''' element; otherwise the result is 3, 2 or 1. ControlliOK returns this value unchanged.
     ''' </summary>
     Private Function PresentiErrori(ByVal NomeFile As String) As Integer
-        Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Inizio metodo: NomeFile={0}", NomeFile))
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Inizio metodo: NomeFile={0}", NomeFile))
         Dim iErrori As Integer = 0
 
         Dim doc As New XPathDocument(NomeFile)
@@ -404,7 +404,7 @@ Partial Public Class GestUniEMensIndiv
             iErrori = 0
         End If
 
-        Log(PlainLogger.LOG_LEVEL.DEBUG, String.Format("Fine metodo: esito={0}", iErrori))
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Fine metodo: esito={0}", iErrori))
         PresentiErrori = iErrori
     End Function
 
@@ -414,7 +414,7 @@ Partial Public Class GestUniEMensIndiv
     ''' Returns True only when every step succeeds.
     ''' </summary>
     Private Function SecurityOK() As Boolean
-        Log(PlainLogger.LOG_LEVEL.DEBUG, "Inizio metodo")
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, "Inizio metodo")
 
         Dim objSecurity As Security = New Security
         SecurityOK = False
@@ -537,14 +537,14 @@ Partial Public Class GestUniEMensIndiv
             End If
 
         Catch ex As Exception
-            Log(PlainLogger.LOG_LEVEL.ERR, ex)
+            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERR, ex)
             SecurityOK = False
             Call ErrorHandler.Handler.Raise(True, Err.Number, "SecurityOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         Finally
 
         End Try
 
-        Log(PlainLogger.LOG_LEVEL.DEBUG, "Fine metodo")
+        PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, "Fine metodo")
     End Function
 
 #End Region

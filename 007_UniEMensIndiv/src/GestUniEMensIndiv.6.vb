@@ -1,4 +1,4 @@
-Imports ErrorHandler
+Imports UniEMensIndiv.ErrorHandler
 Imports System.Collections.Generic
 Imports PlainLogger.PlainLogger
 Imports UniEMensIndiv.OperationData
@@ -23,7 +23,7 @@ Partial Public Class GestUniEMensIndiv
                                           ByVal fRicevutaZIP As String, _
                                           ByVal isEmens As Boolean) As Boolean
         Const METHOD_NAME As String = "GeneraUEmensRicevuta"
-        Log(LOG_LEVEL.INFO, "Inizio metodo: body={0}, NomeFileDaTrasmettere={1}, NomefileReplaceOK={2}, fRicevutaZIP={3}", body, NomeFileDaTrasmettere, NomefileReplaceOK, fRicevutaZIP)
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Inizio metodo: body={0}, NomeFileDaTrasmettere={1}, NomefileReplaceOK={2}, fRicevutaZIP={3}", body, NomeFileDaTrasmettere, NomefileReplaceOK, fRicevutaZIP)
 
 
         Dim streamToTransmit As Stream
@@ -68,7 +68,7 @@ Partial Public Class GestUniEMensIndiv
 
             If Not bIsUniEm Then
                 Msg = "ATTENZIONE: a causa di un problema interno al software il file non può essere generato: si prega di ripetere l'operazione."
-                Log(LOG_LEVEL.ERROR, Msg)
+                PlainLogger.PlainLogger.Log(LOG_LEVEL.ERROR, Msg)
                 GeneraUEmensRicevuta = False
                 ' This throw is caught by the outer handler, which logs it and re-raises with the
                 ' method name prefixed, so the caller gets an error rather than a False result.
@@ -180,14 +180,14 @@ Partial Public Class GestUniEMensIndiv
             End If
         Catch ex As Exception
             'se qualcosa è andato storto annullo 
-            Log(LOG_LEVEL.ERROR, ex)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERROR, ex)
             GeneraUEmensRicevuta = False
             ' Any failure in the steps above ends here and is re-raised with this method added to
             ' the source chain.
             Err.Raise(Err.Number, "GeneraUEmensRicevuta-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         End Try
 
-        Log(LOG_LEVEL.INFO, "Inizio metodo: esito={0}", GeneraUEmensRicevuta)
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Inizio metodo: esito={0}", GeneraUEmensRicevuta)
     End Function
 
 #End Region
@@ -199,7 +199,7 @@ Partial Public Class GestUniEMensIndiv
     ''' OK nel metodo di ritorno da info aggiuntive
     Private Function ImpostaFileOutput() As Boolean
         Const METHOD_NAME As String = "ImpostaFileOutput"
-        Log(LOG_LEVEL.INFO, "Inizio metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Inizio metodo")
 
         Dim argType As Validatore.XSLTArgument
         Dim Ora As Date
@@ -234,7 +234,7 @@ Partial Public Class GestUniEMensIndiv
 
                 argType.Name = "versprot"
                 argType.Value = m_VersProt
-                Log(LOG_LEVEL.INFO, "VersProt Log: arg.Name=""{0}"" arg.Value=""{1}""", argType.Name, argType.Value)
+                PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "VersProt Log: arg.Name=""{0}"" arg.Value=""{1}""", argType.Name, argType.Value)
 
                 argList.AddParam(argType.Name, "", argType.Value)
 
@@ -262,9 +262,9 @@ Partial Public Class GestUniEMensIndiv
                 End If
 
             Catch exc As Exception
-                Log(LOG_LEVEL.ERROR, exc)
+                PlainLogger.PlainLogger.Log(LOG_LEVEL.ERROR, exc)
                 ImpostaFileOutput = False
-                Raise(True, Err.Number, "ImpostaFileOutput-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
+                Handler.Raise(True, Err.Number, "ImpostaFileOutput-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
             End Try
         Finally
             ' The transform is disposed whatever the outcome, including after an error is raised.
@@ -276,7 +276,7 @@ Partial Public Class GestUniEMensIndiv
 
         Me.Refresh()
 
-        Log(LOG_LEVEL.INFO, "Fine metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Fine metodo")
 
     End Function
 
@@ -291,7 +291,7 @@ Partial Public Class GestUniEMensIndiv
     Private Function SalvafileDaTrasmettere(ByRef Nomefile As String) As Boolean
         Const METHOD_NAME As String = "SalvafileDaTrasmettere"
 
-        Log(LOG_LEVEL.INFO, "Inizio metodo: Nomefile={0}", Nomefile)
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Inizio metodo: Nomefile={0}", Nomefile)
 
         Dim bcontinua As Boolean = False
 
@@ -315,12 +315,12 @@ Partial Public Class GestUniEMensIndiv
                 dr = SaveFileDialog1.ShowDialog()
                 If dr = Windows.Forms.DialogResult.Cancel Then
                     bcontinua = False
-                    RaisedError = True
+                    Handler.RaisedError = True
                     Exit Function
                 End If
             End If
         Catch exc As Exception
-            Log(LOG_LEVEL.WARNING, exc)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.WARNING, exc)
             File_SavedFilePath = ""
         End Try
 
@@ -350,12 +350,12 @@ Partial Public Class GestUniEMensIndiv
             SaveFileDialog1.Dispose()
             ' Retries by reopening the dialog until the user keeps the name or cancels twice.
             If SalvafileDaTrasmettere(Nomefile) Then
-                Log(LOG_LEVEL.INFO, "Inizio metodo: bcontinua={0}", True)
+                PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Inizio metodo: bcontinua={0}", True)
                 Return True
             End If
         End If
 
-        Log(LOG_LEVEL.INFO, "Inizio metodo: bcontinua={0}", bcontinua)
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Inizio metodo: bcontinua={0}", bcontinua)
 
         Return bcontinua
     End Function
@@ -371,7 +371,7 @@ Partial Public Class GestUniEMensIndiv
     Protected Function HasCC(ByVal inputFilePath As String, ByVal nodePath As String) As Boolean
         Const METHOD_NAME As String = "HasCC"
 
-        Log(LOG_LEVEL.INFO, "Inizio metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Inizio metodo")
 
         Try
 
@@ -382,11 +382,11 @@ Partial Public Class GestUniEMensIndiv
             ' True when the XPath selects at least one node; only the first match is examined.
             HasCC = myNode IsNot Nothing
         Catch exc As Exception
-            Log(LOG_LEVEL.ERROR, exc)
-            Raise(True, Err.Number, "CCOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERROR, exc)
+            Handler.Raise(True, Err.Number, "CCOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         End Try
 
-        Log(LOG_LEVEL.INFO, "Inizio metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Inizio metodo")
 
     End Function
 
@@ -400,7 +400,7 @@ Partial Public Class GestUniEMensIndiv
     Private Function ImpostaNomeFile(ByVal nomefile As String) As String
         Const METHOD_NAME As String = "ImpostaFileName"
 
-        Log(LOG_LEVEL.INFO, "Inizio metodo: nomeFile={0}", nomefile)
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Inizio metodo: nomeFile={0}", nomefile)
 
         Dim i As Integer, s As String = ""
         Dim cval As String, strval As String = "ABCDEFGHKIJLMNOPQRSTUVZWXY0123456789-_"
@@ -422,7 +422,7 @@ Partial Public Class GestUniEMensIndiv
         End If
         ImpostaNomeFile = s
 
-        Log(LOG_LEVEL.INFO, "Fine metodo: s={0}", s)
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Fine metodo: s={0}", s)
     End Function
 
 
@@ -430,7 +430,7 @@ Partial Public Class GestUniEMensIndiv
         Const METHOD_NAME As String = "btnOK_Click"
 
         btnOK.Visible = False
-        Log(LOG_LEVEL.INFO, "Inizio metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Inizio metodo")
         Try
             PicNomeFile.Visible = True
 
@@ -444,11 +444,11 @@ Partial Public Class GestUniEMensIndiv
             m_CCViewed = False
             Elaborazione(FaseEsecutivaEnum.Phase1_ValidazioneDiConformita)
         Catch exc As Exception
-            Log(LOG_LEVEL.ERROR, exc)
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERROR, exc)
             MessageBox.Show(exc.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
-        Log(LOG_LEVEL.INFO, "Fine metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Fine metodo")
     End Sub
 
     Private Sub btn_V_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_V.Click
@@ -469,7 +469,7 @@ Partial Public Class GestUniEMensIndiv
 
     Private Sub btn_CC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_CC.Click
         Const METHOD_NAME As String = "btn_CC_Click"
-        Log(LOG_LEVEL.INFO, "Inizio metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Inizio metodo")
 
         ' Both buttons stay hidden while the error form is shown and reappear before any further
         ' processing.
@@ -527,7 +527,7 @@ Partial Public Class GestUniEMensIndiv
             Elaborazione(FaseEsecutivaEnum.Phase3_ControlliEstesi)
         End If
 
-        Log(LOG_LEVEL.INFO, "Fine metodo")
+        PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Fine metodo")
     End Sub
 
     Private Sub btn_ctrl1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_ctrl1.Click

@@ -1,6 +1,6 @@
 Imports Validatore.New2005
 Imports PlainLogger.PlainLogger
-Imports ErrorHandler
+Imports UniEMensIndiv.ErrorHandler
 Imports UniEMensIndiv.WS_CC
 Imports System.ServiceModel
 Imports System.Xml
@@ -49,7 +49,7 @@ Namespace ExtServices.CarContrEMens2
         ''' </summary>
         Public Overrides Function CarContrOK(ByVal inputFilePath As String, ByRef nomefileCC As String) As Boolean
 
-            Log(LOG_LEVEL.DEBUG, $"Inizio metodo (inputFilePath={inputFilePath}, nomefileCC={nomefileCC})")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Inizio metodo (inputFilePath={inputFilePath}, nomefileCC={nomefileCC})")
 
             Dim esito As Boolean
             Dim serviceResponsePath As String = ""
@@ -73,7 +73,7 @@ Namespace ExtServices.CarContrEMens2
                 Me.SaveDataSetNodiAssenti(dsErrori, CCErrorResponsePath)
             End If
 
-            Log(LOG_LEVEL.DEBUG, $"Fine metodo (esito={esito}, nomefileCC={nomefileCC})")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Fine metodo (esito={esito}, nomefileCC={nomefileCC})")
 
             Return esito
 
@@ -91,7 +91,7 @@ Namespace ExtServices.CarContrEMens2
         Private Function InserisciCarContr_Uni(ByVal nomefileCC As String, ByVal nomefileXSLTCC As String, ByVal fileValidato As String) As Boolean
             Dim _rc As Boolean
             Dim oTF As Transform = Nothing
-            Log(LOG_LEVEL.DEBUG, $"Inizio metodo (nomefileCC={nomefileCC}, nomefileXSLTCC={nomefileXSLTCC}, fileValidato={fileValidato})")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Inizio metodo (nomefileCC={nomefileCC}, nomefileXSLTCC={nomefileXSLTCC}, fileValidato={fileValidato})")
 
             Try
                 Dim wX As XmlWriter
@@ -121,14 +121,14 @@ Namespace ExtServices.CarContrEMens2
                 wX = Nothing
 
             Catch ex As Exception
-                Log(LOG_LEVEL.ERR, ex)
+                PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
                 _rc = False
                 Call Handler.Raise(True, Err().Number, "InserisciCarContr_Uni-->" & Err().Source, Err().Description, Err().HelpFile, Err().HelpContext)
             Finally
                 If oTF IsNot Nothing Then oTF.Dispose()
             End Try
 
-            Log(LOG_LEVEL.DEBUG, $"Fine metodo (esito={_rc})")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Fine metodo (esito={_rc})")
             Return _rc
 
         End Function
@@ -140,7 +140,7 @@ Namespace ExtServices.CarContrEMens2
         ''' </summary>
         Private Function CaricaFileCarContr(ByVal fileValidato As String, ByRef serviceResponsePath As String) As Boolean
 
-            Log(LOG_LEVEL.DEBUG, $"Inizio metodo (fileValidato={fileValidato}, serviceResponsePath={serviceResponsePath})")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Inizio metodo (fileValidato={fileValidato}, serviceResponsePath={serviceResponsePath})")
 
             Dim _rc As Boolean
 
@@ -251,7 +251,7 @@ Namespace ExtServices.CarContrEMens2
 
                     If request.DataList.Length > 0 Then
 
-                        Log(LOG_LEVEL.DEBUG, $"{request.DataList.Length} CC da richiedere")
+                        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"{request.DataList.Length} CC da richiedere")
 
                         '########INIZIO CHIAMATA AL WS
                         Dim myResp As GetCaratteristicheContributiveResponse2
@@ -260,16 +260,16 @@ Namespace ExtServices.CarContrEMens2
                         Dim countRetry As Integer = 0
 
                         Try
-                            Log(LOG_LEVEL.DEBUG, $"Chiamata a CallCCService (DB2)")
+                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Chiamata a CallCCService (DB2)")
                             myResp = CallCCService(request, countRetry)
                             If (myResp Is Nothing) Then
-                                Log(LOG_LEVEL.ERR, $"CallCCService ha tornato dati nulli dopo {countRetry} tentativi")
+                                PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, $"CallCCService ha tornato dati nulli dopo {countRetry} tentativi")
                                 ' StackFrame().GetMethod().Name gives the name of the method
                                 ' building the message.
                                 CCErrMsg.Add(String.Concat(DateTime.Now.ToString("yyyyMMdd-HHmmss.fff"), "/", New System.Diagnostics.StackFrame().GetMethod().Name, " -- ", "La chiamata al metodo WS_CC.GetCaratteristicheContributive2 ha tornato dati nulli (dopo ", countRetry.ToString, " tentativi)."))
                             End If
                         Catch ex As Exception
-                            Log(LOG_LEVEL.ERR, ex)
+                            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
                             CCErrMsg.Add(String.Concat(DateTime.Now.ToString("yyyyMMdd-HHmmss.fff"), "/", New System.Diagnostics.StackFrame().GetMethod().Name, " -- ", ex.Message, " (dopo ", countRetry.ToString, " tentativi)"))
                         End Try
 
@@ -280,7 +280,7 @@ Namespace ExtServices.CarContrEMens2
 
                                 If myResp.DataList.Count > 0 Then
 
-                                    Log(LOG_LEVEL.DEBUG, $"{myResp.DataList.Count} CC ritornate")
+                                    PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"{myResp.DataList.Count} CC ritornate")
 
                                     myTB = New DataTable
 
@@ -366,29 +366,29 @@ Namespace ExtServices.CarContrEMens2
                                             myDR("PeriodiInterruzione") = Me.BuildDettaglioSospensioni(myResp.DataList(i0).DettaglioSospensioni)
                                             myDR("UnitaProduttive") = myResp.DataList(i0).UnitaProduttive
 
-                                            Log(LOG_LEVEL.DEBUG, $"CC #{i0 + 1}")
-                                            Log(LOG_LEVEL.DEBUG, $"  Matricola={myDR("Matricola")}")
-                                            Log(LOG_LEVEL.DEBUG, $"  AnnoMese={myDR("AnnoMese")}")
-                                            Log(LOG_LEVEL.DEBUG, $"  CSC={myDR("CSC")}")
-                                            Log(LOG_LEVEL.DEBUG, $"  StringaCA={myDR("StringaCA")}")
-                                            Log(LOG_LEVEL.DEBUG, $"  SedeCompetente={myDR("SedeCompetente")}")
-                                            Log(LOG_LEVEL.DEBUG, $"  RaccUL={myDR("RaccUL")}")
-                                            Log(LOG_LEVEL.DEBUG, $"  CodiceFiscaleAzienda={myDR("CodiceFiscaleAzienda")}")
-                                            Log(LOG_LEVEL.DEBUG, $"  DataInizioAttivita={myDR("DataInizioAttivita")}")
-                                            Log(LOG_LEVEL.DEBUG, $"  DataPrelievoCarContrPC={myDR("DataPrelievoCarContrPC")}")
-                                            Log(LOG_LEVEL.DEBUG, $"  DataVariazioneStato={myDR("DataVariazioneStato")}")
-                                            Log(LOG_LEVEL.DEBUG, $"  TipoCessazione={myDR("TipoCessazione")}")
-                                            Log(LOG_LEVEL.DEBUG, $"  PresenzaSospensioni={myDR("PresenzaSospensioni")}")
-                                            Log(LOG_LEVEL.DEBUG, $"  PeriodiInterruzione={myDR("PeriodiInterruzione")}")
-                                            Log(LOG_LEVEL.DEBUG, $"  UnitaProduttive={myDR("UnitaProduttive")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"CC #{i0 + 1}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  Matricola={myDR("Matricola")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  AnnoMese={myDR("AnnoMese")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  CSC={myDR("CSC")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  StringaCA={myDR("StringaCA")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  SedeCompetente={myDR("SedeCompetente")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  RaccUL={myDR("RaccUL")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  CodiceFiscaleAzienda={myDR("CodiceFiscaleAzienda")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  DataInizioAttivita={myDR("DataInizioAttivita")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  DataPrelievoCarContrPC={myDR("DataPrelievoCarContrPC")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  DataVariazioneStato={myDR("DataVariazioneStato")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  TipoCessazione={myDR("TipoCessazione")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  PresenzaSospensioni={myDR("PresenzaSospensioni")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  PeriodiInterruzione={myDR("PeriodiInterruzione")}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  UnitaProduttive={myDR("UnitaProduttive")}")
 
                                             myTB.Rows.Add(myDR)
                                         Else
-                                            Log(LOG_LEVEL.DEBUG, $"CC #{i0 + 1}")
-                                            Log(LOG_LEVEL.DEBUG, $"  Matricola={myResp.DataList(i0).Matricola}")
-                                            Log(LOG_LEVEL.DEBUG, $"  AnnoMese={String.Format("{0}-{1}", myResp.DataList(i0).PeriodoCompetenzaInizio.ToString.Substring(0, 4), myResp.DataList(i0).PeriodoCompetenzaInizio.ToString.Substring(4, 2))}")
-                                            Log(LOG_LEVEL.DEBUG, $"  Esito={myResp.DataList(i0).Esito}")
-                                            Log(LOG_LEVEL.DEBUG, $"  Messaggio={myResp.DataList(i0).Messaggio}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"CC #{i0 + 1}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  Matricola={myResp.DataList(i0).Matricola}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  AnnoMese={String.Format("{0}-{1}", myResp.DataList(i0).PeriodoCompetenzaInizio.ToString.Substring(0, 4), myResp.DataList(i0).PeriodoCompetenzaInizio.ToString.Substring(4, 2))}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  Esito={myResp.DataList(i0).Esito}")
+                                            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"  Messaggio={myResp.DataList(i0).Messaggio}")
                                         End If
                                     Next
 
@@ -402,21 +402,21 @@ Namespace ExtServices.CarContrEMens2
                                     ' which every item has a non-zero Esito still writes the file
                                     ' with no rows and returns True.
                                     _rc = File.Exists(serviceResponsePath)
-                                    Log(LOG_LEVEL.DEBUG, $"Dataset con i risultati scritto sul file {serviceResponsePath}")
+                                    PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Dataset con i risultati scritto sul file {serviceResponsePath}")
 
                                 Else
                                     ' 0 CC tornate nella lista
-                                    Log(LOG_LEVEL.ERR, $"Il web service ha risposto correttamente, ma nessuna CC è stata trovata a fronte dei dati forniti")
+                                    PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, $"Il web service ha risposto correttamente, ma nessuna CC è stata trovata a fronte dei dati forniti")
                                 End If
 
                             Else
                                 ' Oggetto lista nullo
-                                Log(LOG_LEVEL.ERR, $"Il web service ha tornato una response, ma la relativa struttura CC è nulla")
+                                PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, $"Il web service ha tornato una response, ma la relativa struttura CC è nulla")
                             End If
 
                         Else
                             ' Oggetto response nullo
-                            Log(LOG_LEVEL.ERR, $"Il web service ha tornato una response nulla")
+                            PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, $"Il web service ha tornato una response nulla")
                         End If
 
                         ' Any recorded message aborts the run, even if the response file was just
@@ -439,7 +439,7 @@ Namespace ExtServices.CarContrEMens2
                                 writer.Flush()
                                 writer.Close()
                             Catch ex As Exception
-                                Log(LOG_LEVEL.ERR, ex)
+                                PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
                             End Try
 
                             ' This exception is caught by the outer Catch of this method, so the
@@ -452,14 +452,14 @@ Namespace ExtServices.CarContrEMens2
                 End If
 
             Catch ex As Exception
-                Log(LOG_LEVEL.ERR, ex)
+                PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
                 _rc = False
                 Call Handler.Raise(True, Err().Number, "CaricaFileCarContr-->" & Err().Source, Err().Description, Err().HelpFile, Err().HelpContext)
             Finally
 
             End Try
 
-            Log(LOG_LEVEL.DEBUG, $"Fine metodo (bContinua={_rc})")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Fine metodo (bContinua={_rc})")
             Return _rc
 
         End Function
@@ -472,7 +472,7 @@ Namespace ExtServices.CarContrEMens2
         ''' </summary>
         Private Function CallCCService(ByVal request As GetCaratteristicheContributiveRequest2, ByRef outcRetry As Integer) As GetCaratteristicheContributiveResponse2
 
-            Log(LOG_LEVEL.DEBUG, $"Inizio metodo")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Inizio metodo")
 
             Dim response As GetCaratteristicheContributiveResponse2 = Nothing
             Dim certificato As New ResponseCert
@@ -497,9 +497,9 @@ Namespace ExtServices.CarContrEMens2
 
                         comunicaRegClient.ClientCredentials.ClientCertificate.Certificate = certificato.Response
 
-                        Log(LOG_LEVEL.DEBUG, $"Chiamata #{callRetry} a GetCaratteristicheContributive2")
+                        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Chiamata #{callRetry} a GetCaratteristicheContributive2")
                         response = comunicaRegClient.GetCaratteristicheContributive2(request)
-                        Log(LOG_LEVEL.DEBUG, $"Chiamata a GetCaratteristicheContributive2 effettuata")
+                        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Chiamata a GetCaratteristicheContributive2 effettuata")
                     End Using
 
                     ' Se la temporary map è valorizzata significa che è andata bene e quindi non bisogna fare altre chiamate
@@ -507,7 +507,7 @@ Namespace ExtServices.CarContrEMens2
                     If Not response Is Nothing Or (response Is Nothing And callRetry = maxRetry) Then doCall = False
 
                 Catch exPE As ProtocolException
-                    Log(LOG_LEVEL.ERR, exPE)
+                    PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, exPE)
                     'Alla ProtocolException è associata l'impossibilità di utilizzare le quotazioni
                     If callRetry = maxRetry Then
                         ' The proxy fallback starts only when the ProtocolException comes on the
@@ -525,23 +525,23 @@ Namespace ExtServices.CarContrEMens2
                             Using comunicaRegClientProxy = New UniEMensIndiv.WS_CC.CaratteristicheContributiveClient(System.Configuration.ConfigurationManager.AppSettings.Get("BindingWCF"))
                                 Dim defaultProxy As IWebProxy = WebRequest.DefaultWebProxy
                                 Try
-                                    Log(LOG_LEVEL.DEBUG, $"Impostazione proxy di default")
+                                    PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Impostazione proxy di default")
                                     ' A WebProxy with no address sends requests straight to the
                                     ' server. DefaultWebProxy is process-wide, so every
                                     ' WebRequest-based call made meanwhile uses it as well.
                                     WebRequest.DefaultWebProxy = New WebProxy
 
                                     comunicaRegClientProxy.ClientCredentials.ClientCertificate.Certificate = certificato.Response
-                                    Log(LOG_LEVEL.DEBUG, $"Chiamata #{callRetryProxy} a GetCaratteristicheContributive2")
+                                    PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Chiamata #{callRetryProxy} a GetCaratteristicheContributive2")
                                     response = comunicaRegClientProxy.GetCaratteristicheContributive2(request)
-                                    Log(LOG_LEVEL.DEBUG, $"Chiamata a GetCaratteristicheContributive2 effettuata")
+                                    PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Chiamata a GetCaratteristicheContributive2 effettuata")
 
                                     ' Se la temporary map è valorizzata significa che è andata bene e quindi non bisogna fare altre chiamate
                                     ' Se la response è nulla ed è il terzo retry si potrebbe effettuare un'altra chiamata. Non ero sicuro di farlo perchè la response in quel caso è sempre nulla
                                     If Not response Is Nothing Or (response Is Nothing And callRetryProxy = maxRetry) Then doCallProxy = False
                                 Finally
                                     If callRetryProxy = maxRetry Then
-                                        Log(LOG_LEVEL.DEBUG, $"Ripristino proxy precedente")
+                                        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Ripristino proxy precedente")
                                         WebRequest.DefaultWebProxy = defaultProxy
                                     End If
                                 End Try
@@ -553,14 +553,14 @@ Namespace ExtServices.CarContrEMens2
                     End If
 
                 Catch ex As Exception
-                    Log(LOG_LEVEL.ERR, ex)
+                    PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
                     ' Only the error from the third direct call is recorded for the user. Errors
                     ' from earlier calls appear only in the log.
                     If callRetry = maxRetry Then Me._ccErrMsg.Add(String.Concat(DateTime.Now.ToString("yyyyMMdd-HHmmss.fff"), "/", New System.Diagnostics.StackFrame().GetMethod().Name, " -- ", ex.Message))
                 End Try
 
                 If doCall And callRetry < maxRetry Then
-                    Log(LOG_LEVEL.DEBUG, $"Attesa di 3 secondi prima del prossimo tentativo")
+                    PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Attesa di 3 secondi prima del prossimo tentativo")
                     Thread.Sleep(3000)
                 End If
 
@@ -569,7 +569,7 @@ Namespace ExtServices.CarContrEMens2
             ' Proxy calls take precedence in the count. For example, 3 direct calls followed by
             ' success on the 2nd proxy call gives 2.
             outcRetry = IIf(callRetryProxy > 0, callRetryProxy, callRetry)
-            Log(LOG_LEVEL.DEBUG, $"Fine metodo (outcRetry={outcRetry})")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Fine metodo (outcRetry={outcRetry})")
             Return response
 
         End Function
@@ -673,7 +673,7 @@ Namespace ExtServices.CarContrEMens2
         ''' character left over at the end is dropped by the length check.
         ''' </summary>
         Private Function UpdateCA(ByVal stringaCA As String) As String
-            Log(LOG_LEVEL.DEBUG, $"Inizio metodo (stringaCA={stringaCA})")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Inizio metodo (stringaCA={stringaCA})")
 
             Dim rc As String = ""
             Dim appo As String = ""
@@ -706,7 +706,7 @@ Namespace ExtServices.CarContrEMens2
                 rc = Left(rc, rc.Length - 1)
             End If
 
-            Log(LOG_LEVEL.DEBUG, $"Fine metodo (rc={rc})")
+            PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Fine metodo (rc={rc})")
 
             Return rc
         End Function

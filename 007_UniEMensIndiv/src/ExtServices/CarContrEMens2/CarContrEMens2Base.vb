@@ -63,7 +63,7 @@ Public MustInherit Class CarContrEMens2Base
 
     ' Crea un istanza di CarContrEMens2
     Public Shared Function Create(ByVal fileCCErrorResponsePath) As CarContrEMens2Base
-        Return Create(fileCCErrorResponsePath, Utilities.FilesManager.File_XSLTEmensCCPath)
+        Return Create(fileCCErrorResponsePath, FilesManager.File_XSLTEmensCCPath)
     End Function
 
     ' Crea un istanza di CarContrEMens2
