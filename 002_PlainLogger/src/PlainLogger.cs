@@ -418,11 +418,10 @@ namespace PlainLogger {
                 //verifico se il source esiste altrimenti lo ricreo
                 try {
                     // This throws when the source already exists, and that exception is swallowed;
-                    // the five-second pause happens only when the source was really created. The
-                    // configured waiting time is not used here. Creation normally requires
-                    // administrative rights.
+                    // the configured pause (EventLogCreationWaitingTime) happens only when the source
+                    // was really created. Creation normally requires administrative rights.
                     EventLog.CreateEventSource(_evSourceName, _eventLogLogName);
-                    Thread.Sleep(5000);
+                    Thread.Sleep(_eventLogCreationWaitingTime);
                 }
                 catch{}
 

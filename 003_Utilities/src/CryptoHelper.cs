@@ -57,8 +57,13 @@ namespace Utilities
             }
             else
             {
+                // The plain text is shorter than the cipher text by its padding: read to the end (the final
+                // block's padding is checked there) and keep only the bytes read.
                 output = new byte[length];
-                decSource.Read(output, 0, output.Length);
+                int read = 0, n;
+                while ((n = decSource.Read(output, read, output.Length - read)) > 0)
+                    read += n;
+                Array.Resize(ref output, read);
             }
 
             result = new MemoryStream(output);

@@ -20,9 +20,10 @@ Public Class Transform
     Private xslFileName As String
     ''' <summary>
     ''' Read from appSettings once, when the instance is created, so a later change to the
-    ''' configuration file does not reach an instance that already exists.
+    ''' configuration file does not reach an instance that already exists. A missing key gives ""
+    ''' (AddParam refuses Nothing).
     ''' </summary>
-    Dim m_versione As String = ConfigurationSettings.AppSettings.Get("versione")
+    Dim m_versione As String = ConfigurationSettings.AppSettings.Get("versione") & ""
 
     ' classe che effettua la trasformazione
     ' perchè specifichiamo l'XMlurlResolver nella trasformazion?

@@ -388,7 +388,7 @@ Public Class TabCACSC
         Try
 
             Dim Path As String = ""
-            Path = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "controlli\XML\TABCSC.xml")
+            Path = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "Controlli\XML\TABCSC.xml")
 
             DS_CSC = New DataSet()
             DS_CSC.ReadXml(Path, System.Data.XmlReadMode.ReadSchema)
@@ -402,7 +402,7 @@ Public Class TabCACSC
 
 
             sFile = ""
-            sFile = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "controlli\XML\TABCA.xml")
+            sFile = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "Controlli\XML\TABCA.xml")
 
             DS_CA = New DataSet()
             DS_CA.ReadXml(sFile, System.Data.XmlReadMode.ReadSchema)

@@ -44,7 +44,7 @@ Public Class TabQB
                Dim cSql As String = ""
 			Dim cFileMdb As String = ""
 			'crea il nome dell'mdb
-               cFileMdb = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "controlli\XML\QuadroB.xml")
+               cFileMdb = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "Controlli\XML\QuadroB.xml")
                DS_QB = New DataSet()
                DS_QB.ReadXml(cFileMdb, XmlReadMode.ReadSchema)
 

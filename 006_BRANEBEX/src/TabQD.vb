@@ -33,7 +33,7 @@ Public Class TabQD
             Dim cSql As String = ""
             Dim cFileMdb As String = ""
             'crea il nome dell'mdb
-            cFileMdb = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "controlli\XML\QuadroD.xml")
+            cFileMdb = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "Controlli\XML\QuadroD.xml")
             DS_QD = New DataSet()
             DS_QD.ReadXml(cFileMdb, XmlReadMode.ReadSchema)
 

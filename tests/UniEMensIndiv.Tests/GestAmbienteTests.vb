@@ -1,0 +1,105 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Xml.Linq
+Imports Xunit
+Imports UniEMensIndiv
+
+' Job 2: GestAmbiente fetches the control-file collections from the service stand-in (in this process, on a free
+' port); with the service unreachable GestConn is shown and the environment stays uninitialised.
+<Collection("Programma")>
+Public Class GestAmbienteTests
+
+    Friend Shared Function FreePort() As Integer
+        Dim l As New TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        Dim port As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+        Return port
+    End Function
+
+    ''' <summary>
+    ''' A fresh AppDomain (the program's FilesManager and settings start anew) whose configuration is the test's own plus
+    ''' the program's settings and a client endpoint at the given address.
+    ''' </summary>
+    Friend Shared Function ProgramDomain(ByVal address As String) As AppDomain
+        Dim config As XElement = XElement.Load(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile)
+        Dim settings As XElement = config.Element("appSettings")
+        For Each kv In {"FileIndex=Controlli", "EMensFileIndex=ControlliEMens", "EMensIntegrationEnabled=1",
+                        "BindingWCF=BasicHttpBinding_ICaratteristicheContributive", "BindingWCFDC=BasicHttpBinding_ICaratteristicheContributive",
+                        "ProfilazioneControlliEstesi=0", "DC_ErrMsg=Verifica di integrità non riuscita"}
+            settings.Add(New XElement("add", New XAttribute("key", kv.Split("="c)(0)), New XAttribute("value", kv.Split("="c)(1))))
+        Next
+        config.Add(XElement.Parse(
+            "<system.serviceModel><bindings><basicHttpBinding><binding name='b' maxReceivedMessageSize='67108864'>" &
+            "<readerQuotas maxArrayLength='67108864' maxStringContentLength='67108864' /></binding></basicHttpBinding></bindings>" &
+            "<client><endpoint name='BasicHttpBinding_ICaratteristicheContributive' address='" & address & "' binding='basicHttpBinding'" &
+            " bindingConfiguration='b' contract='WS_CC.ICaratteristicheContributive' /></client></system.serviceModel>"))
+        Dim configPath As String = Path.Combine(Path.GetTempPath(), "uei_" & Guid.NewGuid().ToString("N") & ".config")
+        config.Save(configPath)
+        Return AppDomain.CreateDomain("prog_" & Guid.NewGuid().ToString("N"), Nothing,
+            New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, .ConfigurationFile = configPath})
+    End Function
+
+    Friend Shared Function Runner(Of T)(ByVal domain As AppDomain) As T
+        Return CType(domain.CreateInstanceAndUnwrap(GetType(T).Assembly.FullName, GetType(T).FullName), T)
+    End Function
+
+    Public Class AmbienteRunner
+        Inherits MarshalByRefObject
+        Public GestConnShown As Boolean
+
+        ''' <summary>Runs GestAmbiente.Init as Elaborazione does; a GestConn window that opens is left with Ritorno.</summary>
+        Public Function Init() As String()
+            Dim timer As New System.Windows.Forms.Timer With {.Interval = 300}
+            AddHandler timer.Tick, Sub()
+                                       For Each f In System.Windows.Forms.Application.OpenForms.OfType(Of GestConn)().ToList()
+                                           GestConnShown = True
+                                           f.Dispose()
+                                       Next
+                                   End Sub
+            timer.Start()
+            Dim ga As New GestAmbiente()
+            ga.Init(Nothing)
+            timer.Stop()
+            Dim xsltCount As Integer = If(Directory.Exists(FilesManager.Folder_XSLTLocalPath), Directory.GetFiles(FilesManager.Folder_XSLTLocalPath).Length, 0)
+            Dim r As String() = {ga.ComponentiInizializzati.ToString(), ga.VersSFTW, File.Exists(FilesManager.File_IndexPath).ToString(),
+                                 File.Exists(FilesManager.File_IndexEMensPath).ToString(), xsltCount.ToString(), GestConnShown.ToString()}
+            ga.Dispose()
+            Return r
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub InitFetchesTheCollectionsAndGivesTheReleasedVersion()
+        Dim address As String = "http://127.0.0.1:" & FreePort() & "/CaratteristicheContributive"
+        Dim host = ServiceStandIn.Program.Avvia(address)
+        Dim domain = ProgramDomain(address)
+        Try
+            Dim r = Runner(Of AmbienteRunner)(domain).Init()
+            Dim index = XElement.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Collezioni", "Controlli", "Index.xml"))
+            Assert.Equal("True", r(0))
+            Assert.Equal(index.Element("Versione").Element("VersSFTW").Value, r(1))
+            Assert.Equal({"True", "True"}, {r(2), r(3)})
+            Assert.Equal(Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Collezioni", "Controlli", "XSLT")).Length.ToString(), r(4))
+            Assert.Equal("False", r(5))
+        Finally
+            AppDomain.Unload(domain)
+            host.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ServiceUnreachableShowsGestConnAndLeavesItUninitialised()
+        Dim domain = ProgramDomain("http://127.0.0.1:" & FreePort() & "/CaratteristicheContributive")
+        Try
+            Dim r = Runner(Of AmbienteRunner)(domain).Init()
+            Assert.Equal("False", r(0))
+            Assert.Equal("", r(1))
+            Assert.Equal("True", r(5))
+        Finally
+            AppDomain.Unload(domain)
+        End Try
+    End Sub
+
+End Class
