@@ -188,7 +188,7 @@ Public Class GestConn
             m_Password = ""
             bOk = False
             ' This raises the error again with the source prefixed, so btnOK_Click stops before
-            ' Dispose. The dialog stays open and Continua stays False.
+            ' Close. The dialog stays open and Continua stays False.
             Err.Raise(Err.Number, "GestConn:SalvaFile-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         End Try
 
@@ -234,8 +234,8 @@ Public Class GestConn
             m_NumeroPorta = Me.txtPorta.Text
             m_Password = Me.txtPassWord.Text
             m_bContinua = SalvaFile()
-            ' Disposing the form ends the ShowDialog call in Display.
-            Dispose()
+            ' Closing the form ends the ShowDialog call in Display.
+            Close()
         End If
         PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, "Fine metodo")
 
@@ -247,7 +247,7 @@ Public Class GestConn
             IO.File.Delete(m_nomeFileConn)
         End If
         m_bContinua = False
-        Me.Dispose()
+        Me.Close()
     End Sub
 
     Private Sub GestConn_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
@@ -258,7 +258,7 @@ Public Class GestConn
 
     Private Sub btnTorna_Click(sender As Object, e As EventArgs) Handles btnTorna.Click
         m_bContinua = False
-        Dispose()
+        Close()
     End Sub
 
     Private Sub GestConn_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -532,9 +532,9 @@ Public Class GestGravita
 
             'Andiamo a disabilitare la visualizzazione del form
             m_Continua = 1
-            ' Disposing ends the ShowDialog opened from Display(0), which hands control back to
+            ' Closing ends the ShowDialog opened from Display(0), which hands control back to
             ' CaricaErrori.
-            Me.Dispose()
+            Me.Close()
         Catch ex As Exception
             PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
             ' Clearing the name tells CaricaErrori to keep the original file.
@@ -1144,12 +1144,12 @@ Public Class GestGravita
     End Sub
 
     ''' <summary>
-    ''' Disposing ends the dialog's ShowDialog. m_NomeFileForzato stays unset, so CaricaErrori
+    ''' Closing ends the dialog's ShowDialog. m_NomeFileForzato stays unset, so CaricaErrori
     ''' leaves NomeFileUniEMens unchanged.
     ''' </summary>
     Private Sub btnAnnulla_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAnnulla.Click
         m_Continua = 2
-        Me.Dispose()
+        Me.Close()
     End Sub
 
     Private Sub btnContinua_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnContinua.Click

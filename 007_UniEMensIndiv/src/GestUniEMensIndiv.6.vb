@@ -668,7 +668,7 @@ Partial Public Class GestUniEMensIndiv
             If m_bDaErroreDisplay Then
                 End
             Else
-                Me.Dispose()
+                Me.Close()
             End If
         End If
     End Sub

@@ -136,7 +136,7 @@ Public Class Log
     End Sub
 
     Private Sub btnTorna_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTorna.Click
-        Me.Dispose()
+        Me.Close()
     End Sub
 
     Private Sub btnEsc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEsc.Click

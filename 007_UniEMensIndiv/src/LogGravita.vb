@@ -103,7 +103,7 @@ Public Class LogGravita
     End Sub
 
     Private Sub btnTorna_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnTorna.Click
-        Me.Dispose()
+        Me.Close()
     End Sub
     ''' <summary>
     ''' End stops the whole application at once, not just this dialog.

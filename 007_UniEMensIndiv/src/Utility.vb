@@ -139,7 +139,7 @@ Public Class Utility
 
             Dim oFileStream As FileStream
             oFileStream = New FileStream(OutputFileName, FileMode.Create, FileAccess.Write)
-            oFileStream.Write(byteArr, 0, byteArr.Length - 1)
+            oFileStream.Write(byteArr, 0, byteArr.Length)
 
             oFileStream.Flush()
             oFileStream.Close()
@@ -622,10 +622,10 @@ Public Class Utility
     End Sub
 
     ''' <summary>
-    ''' Dispose closes the modal form and releases it, so this instance cannot be shown again.
+    ''' Close ends the modal dialog; the caller releases the form.
     ''' </summary>
     Private Sub btnTorna_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTorna.Click
-        Dispose()
+        Close()
     End Sub
 
     Private Sub cmdSfoglia_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSfoglia.Click

@@ -19,22 +19,12 @@ Public Class GestAmbienteTests
     End Function
 
     ''' <summary>
-    ''' A fresh AppDomain (the program's FilesManager and settings start anew) whose configuration is the test's own plus
-    ''' the program's settings and a client endpoint at the given address.
+    ''' A fresh AppDomain (the program's FilesManager and settings start anew) whose configuration is the test's own with
+    ''' the client endpoint at the given address.
     ''' </summary>
     Friend Shared Function ProgramDomain(ByVal address As String) As AppDomain
         Dim config As XElement = XElement.Load(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile)
-        Dim settings As XElement = config.Element("appSettings")
-        For Each kv In {"FileIndex=Controlli", "EMensFileIndex=ControlliEMens", "EMensIntegrationEnabled=1",
-                        "BindingWCF=BasicHttpBinding_ICaratteristicheContributive", "BindingWCFDC=BasicHttpBinding_ICaratteristicheContributive",
-                        "ProfilazioneControlliEstesi=0", "DC_ErrMsg=Verifica di integrità non riuscita"}
-            settings.Add(New XElement("add", New XAttribute("key", kv.Split("="c)(0)), New XAttribute("value", kv.Split("="c)(1))))
-        Next
-        config.Add(XElement.Parse(
-            "<system.serviceModel><bindings><basicHttpBinding><binding name='b' maxReceivedMessageSize='67108864'>" &
-            "<readerQuotas maxArrayLength='67108864' maxStringContentLength='67108864' /></binding></basicHttpBinding></bindings>" &
-            "<client><endpoint name='BasicHttpBinding_ICaratteristicheContributive' address='" & address & "' binding='basicHttpBinding'" &
-            " bindingConfiguration='b' contract='WS_CC.ICaratteristicheContributive' /></client></system.serviceModel>"))
+        config.Element("system.serviceModel").Element("client").Element("endpoint").SetAttributeValue("address", address)
         Dim configPath As String = Path.Combine(Path.GetTempPath(), "uei_" & Guid.NewGuid().ToString("N") & ".config")
         config.Save(configPath)
         Return AppDomain.CreateDomain("prog_" & Guid.NewGuid().ToString("N"), Nothing,
@@ -45,8 +35,24 @@ Public Class GestAmbienteTests
         Return CType(domain.CreateInstanceAndUnwrap(GetType(T).Assembly.FullName, GetType(T).FullName), T)
     End Function
 
-    Public Class AmbienteRunner
+    ''' <summary>
+    ''' Code run in the program's domain. Under Mono, System.Web's HttpRuntime (touched by FENVIRIO's ResolveFileUrl in
+    ''' phase 3) puts its own configuration system in place, which in a non-default AppDomain no longer reads the
+    ''' domain's configuration file: it is started here and the domain's own system put back.
+    ''' </summary>
+    Public MustInherit Class ProgramRunner
         Inherits MarshalByRefObject
+        Protected Sub New()
+            Dim field = GetType(System.Configuration.ConfigurationManager).GetField("configSystem", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+            Dim own = If(field Is Nothing, Nothing, field.GetValue(Nothing))
+            Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(Type.GetType("System.Web.HttpRuntime, System.Web, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a").TypeHandle)
+            If own IsNot Nothing Then field.SetValue(Nothing, own)
+            PlainLogger.PlainLogger.Enabled = True
+        End Sub
+    End Class
+
+    Public Class AmbienteRunner
+        Inherits ProgramRunner
         Public GestConnShown As Boolean
 
         ''' <summary>Runs GestAmbiente.Init as Elaborazione does; a GestConn window that opens is left with Ritorno.</summary>

@@ -1,7 +1,5 @@
 Imports System.Configuration
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports System.ServiceModel
 Imports System.ServiceModel.Configuration
 Imports System.Xml
@@ -11,7 +9,7 @@ Imports Xunit
 
 ''' <summary>
 ''' Phase 2 through the program's own service classes, against the service stand-in
-''' (stubs/ServiceStandIn) started in this process on a free loopback port, with the control
+''' (stubs/ServiceStandIn) started in this process at the client's loopback address, with the control
 ''' files of its Controlli collection.
 ''' </summary>
 <Collection("Programma")>
@@ -22,24 +20,10 @@ Public Class Phase2Tests
     Private ReadOnly input As String
 
     ''' <summary>
-    ''' One free port for the whole run: the client's configuration is read once per process.
+    ''' The address of the program's client endpoint in the tests' configuration (a loopback port
+    ''' kept for the tests): the stand-in listens there.
     ''' </summary>
-    Private Shared ReadOnly indirizzo As String = PuntaIlClient()
-
-    Private Shared Function PuntaIlClient() As String
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim ret As String = String.Format("http://127.0.0.1:{0}/CaratteristicheContributive", CType(listener.LocalEndpoint, IPEndPoint).Port)
-        listener.Stop()
-
-        ' The program's client reads the address of its endpoint from the configuration.
-        Dim config As System.Configuration.Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
-        Dim client As ClientSection = CType(config.GetSection("system.serviceModel/client"), ClientSection)
-        client.Endpoints(0).Address = New Uri(ret)
-        config.Save()
-        ConfigurationManager.RefreshSection("system.serviceModel/client")
-        Return ret
-    End Function
+    Private Shared ReadOnly indirizzo As String = CType(ConfigurationManager.GetSection("system.serviceModel/client"), ClientSection).Endpoints(0).Address.ToString()
 
     Public Sub New()
         host = ServiceStandIn.Program.Avvia(indirizzo)

@@ -104,7 +104,7 @@ Public Class AzSenzaCC
     End Sub
 
     Private Sub btnESC1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnESC1.Click
-        Me.Dispose()
+        Me.Close()
     End Sub
 End Class
 End Namespace

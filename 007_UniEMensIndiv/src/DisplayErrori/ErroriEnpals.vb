@@ -125,7 +125,7 @@ Public Class ErroriEnpals
     End Sub
 
     Private Sub btnESC1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnESC1.Click
-        Me.Dispose()
+        Me.Close()
     End Sub
 
 End Class

@@ -210,8 +210,8 @@ Public Class ErroriListaPosPA
     End Sub
 
     Private Sub btnESC1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnESC1.Click
-        ' Disposing closes the form without touching m_bContinua, so the result stays False.
-        Me.Dispose()
+        ' Closing the form leaves m_bContinua as it is, so the result stays False.
+        Me.Close()
     End Sub
 End Class
 End Namespace

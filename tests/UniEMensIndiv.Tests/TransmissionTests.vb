@@ -1,0 +1,124 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Xml.Linq
+Imports Xunit
+Imports UniEMensIndiv
+Imports WinForms = System.Windows.Forms
+
+' Jobs 4 and 10: phase 4 in "Valida File e genera Flusso" mode makes the .UniEM (behind the gate), and Utility's
+' distinta verifies, decrypts and decodes it; an altered file is refused. Job 12: restart.dat is replayed.
+<Collection("Programma")>
+Public Class TransmissionTests
+
+    Public Class TransmissionRunner
+        Inherits GestAmbienteTests.ProgramRunner
+        Public Messages As New List(Of String)
+
+        ''' <summary>Closes modal message boxes as a user would, keeping their text (Mono's message box form).</summary>
+        Private Function Closer() As WinForms.Timer
+            Dim t As New WinForms.Timer With {.Interval = 300}
+            AddHandler t.Tick, Sub()
+                                   For Each f In WinForms.Application.OpenForms.Cast(Of WinForms.Form)().ToList()
+                                       If f.GetType().Name.Contains("MessageBox") Then
+                                           Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                           f.Close()
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            Return t
+        End Function
+
+        Private Shared Function Invoke(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
+            Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+        End Function
+
+        ''' <summary>Fetches the collections, then runs phases 1-4 in Validazione mode on the file; returns the .UniEM files made.</summary>
+        Public Function Valida(ByVal inputFile As String) As String()
+            Dim ga As New GestAmbiente()
+            ga.Init(Nothing)
+            If Not ga.ComponentiInizializzati Then Return {}
+            Dim timer = Closer()
+            FilesManager.IsTestRun = False
+            Dim g As GestUniEMensIndiv = GestUniEMensIndiv.InitForm(ModalitaEsecuzioneEnum.VALIDAZIONE, Nothing)
+            ' The user's click on OK, then the window is left as Ritorno leaves it.
+            AddHandler g.Shown, Sub() g.BeginInvoke(New Action(Sub()
+                                                                   Invoke(g, "btnOK_Click", g, EventArgs.Empty)
+                                                                   g.Dispose()
+                                                               End Sub))
+            g.Display(inputFile, Nothing)
+            timer.Stop()
+            Return Directory.GetFiles(FilesManager.Folder_OutputPath, "*.UniEM").Concat(Directory.GetFiles(FilesManager.Folder_BackupPath, "*.UniEM")).ToArray()
+        End Function
+
+        ''' <summary>
+        ''' Utility's distinta (MostraDistinta, as its OK button runs it) on a .UniEM, with or without the old-format box;
+        ''' returns the page shown in the Log window ("" when none) and the messages.
+        ''' </summary>
+        Public Function Distinta(ByVal uniem As String, ByVal oldFormat As Boolean) As String()
+            Dim page As String = ""
+            Messages.Clear()
+            Dim timer = Closer()
+            Dim logCloser As New WinForms.Timer With {.Interval = 300}
+            AddHandler logCloser.Tick, Sub()
+                                           For Each f In WinForms.Application.OpenForms.OfType(Of UniEMensIndiv.Log)().ToList()
+                                               page = File.ReadAllText(Path.Combine(FilesManager.Folder_TempPath, "LogControlli.html"), Text.Encoding.Unicode)
+                                               f.Dispose()
+                                           Next
+                                       End Sub
+            logCloser.Start()
+            Dim u As New Utility()
+            CType(u.GetType().GetProperty("chkOldUniemFormat", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(u), WinForms.CheckBox).Checked = oldFormat
+            Invoke(u, "MostraDistinta", uniem)
+            logCloser.Stop()
+            timer.Stop()
+            u.Dispose()
+            Return {page, String.Join(" | ", Messages)}
+        End Function
+    End Class
+
+    Private Shared Function Esempio(ByVal name As String, <Runtime.CompilerServices.CallerFilePath> Optional src As String = "") As String
+        Return Path.Combine(Path.GetDirectoryName(src), "..", "..", "stubs", "ServiceStandIn", "Esempi", name)
+    End Function
+
+    <Fact>
+    Public Sub ValidaMakesTheUniEMThatTheDistintaVerifiesAndDecodes()
+        Dim address As String = "http://127.0.0.1:" & GestAmbienteTests.FreePort() & "/CaratteristicheContributive"
+        Dim host = ServiceStandIn.Program.Avvia(address)
+        Dim domain = GestAmbienteTests.ProgramDomain(address)
+        Try
+            Dim input = Path.Combine(Path.GetTempPath(), "Denuncia" & Guid.NewGuid().ToString("N").Substring(0, 6) & ".xml")
+            File.Copy(Esempio("Esempio_Valido.xml"), input)
+            Dim r = GestAmbienteTests.Runner(Of TransmissionRunner)(domain)
+            Dim made = r.Valida(input)
+            Dim uniem = made.Single(Function(f) f.Contains("output") AndAlso f.Contains("_Ricevuta_OK_"))
+            Assert.Contains(made, Function(f) f.Contains("backup") AndAlso Path.GetFileName(f) = Path.GetFileName(uniem))
+
+            ' the distinta opens it: signature verified, body decrypted and decoded, LogDistinta page shown
+            Dim shown = r.Distinta(uniem, False)
+            Assert.Contains("Alfa Meccanica srl", shown(0))
+            Assert.Contains("BNCLRA85M41F205C", shown(0))
+
+            ' one byte of the encrypted entry changed: the signature no longer matches and the file is refused
+            Dim entries = PlainLogger.ZipHelper.Unzip(uniem)
+            Dim cry = entries.Single(Function(e) e.FileName.EndsWith("cry")).Stream
+            Dim bytes = CType(cry, MemoryStream).ToArray()
+            bytes(bytes.Length \ 2) = bytes(bytes.Length \ 2) Xor CByte(1)
+            entries.Single(Function(e) e.FileName.EndsWith("cry")).Stream = New MemoryStream(bytes)
+            Dim altered = Path.Combine(Path.GetTempPath(), Path.GetFileName(uniem))
+            File.WriteAllBytes(altered, PlainLogger.ZipHelper.Zip(entries).ToArray())
+            Dim refused = r.Distinta(altered, False)
+            Assert.Equal("", refused(0))
+            Assert.Contains("File non prodotto con il software di controllo", refused(1))
+
+            ' with the old-format box the file goes the SignClass/CryptClass way, whose signature it does not carry
+            Dim oldWay = r.Distinta(uniem, True)
+            Assert.Equal("", oldWay(0))
+            Assert.Contains("File non prodotto con il software di controllo", oldWay(1))
+        Finally
+            AppDomain.Unload(domain)
+            host.Close()
+        End Try
+    End Sub
+
+End Class
