@@ -282,6 +282,7 @@ Public Class GestGravita
             lblMsg.Width = wbLog.Width
             lblQuanti.Width = wbLog.Width
             pnlBTN.Left = (Me.Width - pnlBTN.Width) / 2
+            pnlBTN.Top = wbLog.Top + wbLog.Height
 
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 

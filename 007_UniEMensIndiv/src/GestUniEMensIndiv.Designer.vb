@@ -135,7 +135,6 @@ Partial Class GestUniEMensIndiv
         Me.Panel3.Controls.Add(Me.lblNomeFile)
         Me.Panel3.Font = New System.Drawing.Font("Microsoft Sans Serif", 13.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel, CType(0, Byte))
         Me.Panel3.Location = New System.Drawing.Point(0, 2)
-        Me.Panel3.MaximumSize = New System.Drawing.Size(623, 47)
         Me.Panel3.MinimumSize = New System.Drawing.Size(623, 47)
         Me.Panel3.Name = "Panel3"
         Me.Panel3.Size = New System.Drawing.Size(623, 47)

@@ -68,6 +68,7 @@ Public Class LogGravita
             Me.wbLog.Height = Me.Height - Me.pnlBTN.Height - Me.picTesta.Height - Me.lblMsg.Height - 50
             Me.lblMsg.Width = Me.wbLog.Width
             Me.pnlBTN.Left = (Me.Width - Me.pnlBTN.Width) / 2
+            Me.pnlBTN.Top = Me.wbLog.Top + Me.wbLog.Height
             Cursor.Current = Cursors.Default
             ' Blocks until Ritorno disposes the form; Uscita ends the process and never returns
             ' here.

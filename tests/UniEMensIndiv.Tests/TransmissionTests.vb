@@ -52,6 +52,33 @@ Public Class TransmissionTests
         End Function
 
         ''' <summary>
+        ''' Starts the program's main window with restart.dat in the working folder; the processing window that the
+        ''' replay opens is run (OK) and left. Returns whether restart.dat is still there, the file taken up and the
+        ''' .UniEM files made.
+        ''' </summary>
+        Public Function Restart(ByVal inputFile As String, ByVal isTestRun As Integer) As String()
+            File.WriteAllText("restart.dat", String.Format("<restartdata><userFileName>{0}</userFileName><isTestRun>{1}</isTestRun></restartdata>", inputFile, isTestRun))
+            Dim timer = Closer()
+            Dim idx As New Index()
+            Dim runs As New WinForms.Timer With {.Interval = 300}
+            AddHandler runs.Tick, Sub()
+                                      Dim g = WinForms.Application.OpenForms.OfType(Of GestUniEMensIndiv)().FirstOrDefault()
+                                      If g IsNot Nothing Then
+                                          Invoke(g, "btnOK_Click", g, EventArgs.Empty)
+                                          g.Dispose()
+                                      ElseIf idx.Visible Then
+                                          runs.Stop()
+                                          idx.Close()
+                                      End If
+                                  End Sub
+            runs.Start()
+            idx.ShowDialog()
+            timer.Stop()
+            Return {File.Exists("restart.dat").ToString(), FilesManager.File_UNIEMENSInputFilePath, FilesManager.IsTestRun.ToString(),
+                    String.Join(";", Directory.GetFiles(FilesManager.Folder_OutputPath, "*_Ricevuta_OK_*.UniEM"))}
+        End Function
+
+        ''' <summary>
         ''' Utility's distinta (MostraDistinta, as its OK button runs it) on a .UniEM, with or without the old-format box;
         ''' returns the page shown in the Log window ("" when none) and the messages.
         ''' </summary>
@@ -76,6 +103,24 @@ Public Class TransmissionTests
             Return {page, String.Join(" | ", Messages)}
         End Function
     End Class
+
+    <Fact>
+    Public Sub RestartDatIsTakenUpWithItsFileAndModeAndDeleted()
+        Dim address As String = "http://127.0.0.1:" & GestAmbienteTests.FreePort() & "/CaratteristicheContributive"
+        Dim host = ServiceStandIn.Program.Avvia(address)
+        Dim domain = GestAmbienteTests.ProgramDomain(address)
+        Try
+            Dim input = Path.Combine(Path.GetTempPath(), "Riavvio" & Guid.NewGuid().ToString("N").Substring(0, 6) & ".xml")
+            File.Copy(Esempio("Esempio_Valido.xml"), input)
+            Dim r = GestAmbienteTests.Runner(Of TransmissionRunner)(domain).Restart(input, 0)
+            Assert.Equal({"False", input, "False"}, r.Take(3).ToArray())
+            Assert.Contains(Path.GetFileNameWithoutExtension(input) & "_Ricevuta_OK_", r(3))
+        Finally
+            AppDomain.Unload(domain)
+            host.Close()
+            File.Delete("restart.dat")
+        End Try
+    End Sub
 
     Private Shared Function Esempio(ByVal name As String, <Runtime.CompilerServices.CallerFilePath> Optional src As String = "") As String
         Return Path.Combine(Path.GetDirectoryName(src), "..", "..", "stubs", "ServiceStandIn", "Esempi", name)

@@ -106,5 +106,13 @@ Public Class AzSenzaCC
     Private Sub btnESC1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnESC1.Click
         Me.Close()
     End Sub
+
+    ''' <summary>
+    ''' Under Mono, ShowDialog disables a form whose window the Show in Display already made, so its
+    ''' buttons would not answer: the modal window is enabled again as it appears.
+    ''' </summary>
+    Private Sub Form_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Me.Visible And Me.Modal Then Me.Enabled = True
+    End Sub
 End Class
 End Namespace

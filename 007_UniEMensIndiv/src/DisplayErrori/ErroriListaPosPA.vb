@@ -213,5 +213,13 @@ Public Class ErroriListaPosPA
         ' Closing the form leaves m_bContinua as it is, so the result stays False.
         Me.Close()
     End Sub
+
+    ''' <summary>
+    ''' Under Mono, ShowDialog disables a form whose window the Show in Display already made, so its
+    ''' buttons would not answer: the modal window is enabled again as it appears.
+    ''' </summary>
+    Private Sub Form_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Me.Visible And Me.Modal Then Me.Enabled = True
+    End Sub
 End Class
 End Namespace

@@ -346,7 +346,8 @@ Namespace ExtServices.CarContrExEnpals
         End Function
 
         ''' <summary>
-        ''' Returns True both after a successful merge and when there is nothing to request; in the
+        ''' Returns True both after a merge that leaves no PosSportSpet without Denominazione and when
+        ''' there is nothing to request; in the
         ''' second case nomefileCC is set to the input file. A service error is thrown out of here.
         ''' </summary>
         Public Overrides Function EnpalsServiceOK(inputFilePath As String, ByRef nomefileCC As String, nomefileXSLTCC_Local As String) As Boolean
@@ -363,7 +364,7 @@ Namespace ExtServices.CarContrExEnpals
 
             If bReturn Then
                 'servizio di interrogazione CC OK: effettuo l'inserimento CC nel file validato
-                bReturn = InserisciCarContr_Uni(nomefileCC, nomefileXSLTCC_Local, inputFilePath)
+                bReturn = InserisciCarContr_Uni(nomefileCC, nomefileXSLTCC_Local, inputFilePath) AndAlso Not AssentiCCEnpals(nomefileCC)
             Else
                 'servizio di interrogazione CC KO, nomefileCC viene messo a true perché il controllo OK che viene fatto dopo la chiamata a questo metodo
                 'occorre per gestire il caso in cui non ci sono CC da inserire e, a fronte di eventuali errori innestatisi, sarà cura del controllo successivo 
@@ -372,8 +373,8 @@ Namespace ExtServices.CarContrExEnpals
                 bReturn = True
             End If
 
-            ' Reached only when the XSLT merge returned False; the error file then lists the
-            ' entries still missing in the output.
+            ' Reached when positions the service does not know are still without Denominazione
+            ' after the merge; the error file lists them.
             If Not bReturn Then
                 'Si è verificato un errore nella chiamata al servizio di interrogazione Enpals o nel successivo inserimento delle CC Enpals
                 'Genero il file XML con gli errori
