@@ -53,9 +53,12 @@ Public Class ScreensTests
                                                ElseIf TypeOf f Is CCViewer Then
                                                    r(name) = Find(f, "txtMsg").Text & ": " & File.ReadAllText(FilesManager.File_CCViewerLoadTempFile)
                                                End If
-                                               For Each b In answers(name)
-                                                   Click(f, b)
-                                               Next
+                                               ' clicked after the tick, so that the timer goes on answering the windows these open
+                                               f.BeginInvoke(New Action(Sub()
+                                                                            For Each b In answers(name)
+                                                                                Click(f, b)
+                                                                            Next
+                                                                        End Sub))
                                            ElseIf Not f.GetType().Namespace.StartsWith("UniEMensIndiv") Then
                                                ' Mono's message box or file dialog
                                                r("seen") &= name & ";"
