@@ -20,12 +20,13 @@ Public Class GestAmbienteTests
 
     ''' <summary>
     ''' A fresh AppDomain (the program's FilesManager and settings start anew) whose configuration is the test's own with
-    ''' the client endpoint at the given address.
+    ''' the client endpoint at the given address and a log of its own.
     ''' </summary>
     Friend Shared Function ProgramDomain(ByVal address As String) As AppDomain
         Dim config As XElement = XElement.Load(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile)
         config.Element("system.serviceModel").Element("client").Element("endpoint").SetAttributeValue("address", address)
         Dim configPath As String = Path.Combine(Path.GetTempPath(), "uei_" & Guid.NewGuid().ToString("N") & ".config")
+        config.Element("appSettings").Elements("add").Single(Function(a) CStr(a.Attribute("key")) = "LogFileName").SetAttributeValue("value", Path.ChangeExtension(configPath, ".log"))
         config.Save(configPath)
         Return AppDomain.CreateDomain("prog_" & Guid.NewGuid().ToString("N"), Nothing,
             New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, .ConfigurationFile = configPath})
