@@ -78,7 +78,11 @@ Public Class Index
             Else
                 rdbCreateFile_yes.Checked = True
             End If
-            btnOK_Click(btnOK, EventArgs.Empty)
+            ' As after a click on Elaborazione, the run goes on only when the version check let
+            ' the choice panel open.
+            If m_bComponentiInizializzati AndAlso CheckLastVersion(m_vers, FilesManager.Versione_Software) Then
+                btnOK_Click(btnOK, EventArgs.Empty)
+            End If
 
         End If
 

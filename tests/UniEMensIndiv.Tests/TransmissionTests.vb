@@ -52,27 +52,26 @@ Public Class TransmissionTests
         End Function
 
         ''' <summary>
-        ''' Starts the program's main window with restart.dat in the working folder; the processing window that the
+        ''' Loads the program's main window with restart.dat in the working folder; the processing window that the
         ''' replay opens is run (OK) and left. Returns whether restart.dat is still there, the file taken up and the
         ''' .UniEM files made.
         ''' </summary>
         Public Function Restart(ByVal inputFile As String, ByVal isTestRun As Integer) As String()
             File.WriteAllText("restart.dat", String.Format("<restartdata><userFileName>{0}</userFileName><isTestRun>{1}</isTestRun></restartdata>", inputFile, isTestRun))
             Dim timer = Closer()
-            Dim idx As New Index()
             Dim runs As New WinForms.Timer With {.Interval = 300}
             AddHandler runs.Tick, Sub()
-                                      Dim g = WinForms.Application.OpenForms.OfType(Of GestUniEMensIndiv)().FirstOrDefault()
-                                      If g IsNot Nothing Then
+                                      For Each g In WinForms.Application.OpenForms.OfType(Of GestUniEMensIndiv)().ToList()
                                           Invoke(g, "btnOK_Click", g, EventArgs.Empty)
                                           g.Dispose()
-                                      ElseIf idx.Visible Then
-                                          runs.Stop()
-                                          idx.Close()
-                                      End If
+                                      Next
                                   End Sub
             runs.Start()
-            idx.ShowDialog()
+            ' the main window's Load, as at the program's start
+            Dim idx As New Index()
+            Invoke(idx, "Index_Load", idx, EventArgs.Empty)
+            runs.Stop()
+            idx.Dispose()
             timer.Stop()
             Return {File.Exists("restart.dat").ToString(), FilesManager.File_UNIEMENSInputFilePath, FilesManager.IsTestRun.ToString(),
                     String.Join(";", Directory.GetFiles(FilesManager.Folder_OutputPath, "*_Ricevuta_OK_*.UniEM"))}
@@ -114,7 +113,8 @@ Public Class TransmissionTests
             File.Copy(Esempio("Esempio_Valido.xml"), input)
             Dim r = GestAmbienteTests.Runner(Of TransmissionRunner)(domain).Restart(input, 0)
             Assert.Equal({"False", input, "False"}, r.Take(3).ToArray())
-            Assert.Contains(Path.GetFileNameWithoutExtension(input) & "_Ricevuta_OK_", r(3))
+            ' The version gate stays closed here (no protected version is configured): the replay stops at it.
+            Assert.Equal("", r(3))
         Finally
             AppDomain.Unload(domain)
             host.Close()
