@@ -6,7 +6,7 @@ Imports UniEMensIndiv
 Imports WinForms = System.Windows.Forms
 
 ' Jobs 4 and 10: phase 4 in "Valida File e genera Flusso" mode makes the .UniEM (behind the gate), and Utility's
-' distinta verifies, decrypts and decodes it; an altered file is refused. Job 12: restart.dat is replayed.
+' distinta verifies, decrypts and decodes it; an altered file is refused. Job 12: restart.dat is replayed. Job 13: Ritorno warns while the file is unsaved.
 <Collection("Programma")>
 Public Class TransmissionTests
 
@@ -49,6 +49,42 @@ Public Class TransmissionTests
             g.Display(inputFile, Nothing)
             timer.Stop()
             Return Directory.GetFiles(FilesManager.Folder_OutputPath, "*.UniEM").Concat(Directory.GetFiles(FilesManager.Folder_BackupPath, "*.UniEM")).ToArray()
+        End Function
+
+        ''' <summary>
+        ''' Job 13: after phase 4 in Validazione mode, without "Salva file...", Ritorno asks first. Answers "No" (the
+        ''' window stays), then Ritorno again and "Yes" (the window goes back). Returns the questions asked and whether
+        ''' the window was still open after "No".
+        ''' </summary>
+        Public Function RitornoSenzaSalvare(ByVal inputFile As String) As String()
+            Dim ga As New GestAmbiente()
+            ga.Init(Nothing)
+            Dim asked As New List(Of String)
+            Dim openAfterNo As Boolean = False
+            FilesManager.IsTestRun = False
+            Dim g As GestUniEMensIndiv = GestUniEMensIndiv.InitForm(ModalitaEsecuzioneEnum.VALIDAZIONE, Nothing)
+            Dim ritorno = CType(g.Controls.Find("btnContinua", True)(0), WinForms.Button)
+            Dim answers As New WinForms.Timer With {.Interval = 300}
+            AddHandler answers.Tick, Sub()
+                                         For Each f In WinForms.Application.OpenForms.Cast(Of WinForms.Form)().Where(Function(x) x.GetType().Name.Contains("MessageBox")).ToList()
+                                             asked.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                                             Dim answer = If(asked.Count = 1, "No", "Yes")
+                                             Dim b = f.Controls.OfType(Of WinForms.Button)().First(Function(x) x.Text.Replace("&", "") = answer)
+                                             b.BeginInvoke(New WinForms.MethodInvoker(AddressOf b.PerformClick))
+                                             If asked.Count = 1 Then ritorno.BeginInvoke(New Action(Sub()
+                                                                                                     openAfterNo = g.Visible
+                                                                                                     ritorno.PerformClick()
+                                                                                                 End Sub))
+                                         Next
+                                     End Sub
+            answers.Start()
+            AddHandler g.Shown, Sub() g.BeginInvoke(New Action(Sub()
+                                                                   Invoke(g, "btnOK_Click", g, EventArgs.Empty)
+                                                                   ritorno.PerformClick()
+                                                               End Sub))
+            g.Display(inputFile, Nothing)
+            answers.Stop()
+            Return {String.Join(" | ", asked), openAfterNo.ToString(), g.Visible.ToString()}
         End Function
 
         ''' <summary>
@@ -102,6 +138,22 @@ Public Class TransmissionTests
             Return {page, String.Join(" | ", Messages)}
         End Function
     End Class
+
+    <Fact>
+    Public Sub RitornoWarnsWhileTheUniEMIsUnsaved_NoStays_YesGoesBack()
+        Dim address As String = "http://127.0.0.1:" & GestAmbienteTests.FreePort() & "/CaratteristicheContributive"
+        Dim host = ServiceStandIn.Program.Avvia(address)
+        Dim domain = GestAmbienteTests.ProgramDomain(address)
+        Try
+            Dim r = GestAmbienteTests.Runner(Of TransmissionRunner)(domain).RitornoSenzaSalvare(Esempio("Esempio_Valido.xml"))
+            Assert.Contains("non è stato ancora salvato", r(0))
+            Assert.Equal(2, r(0).Split("|"c).Length)
+            Assert.Equal({"True", "False"}, {r(1), r(2)})
+        Finally
+            AppDomain.Unload(domain)
+            host.Close()
+        End Try
+    End Sub
 
     <Fact>
     Public Sub RestartDatIsTakenUpWithItsFileAndModeAndDeleted()
