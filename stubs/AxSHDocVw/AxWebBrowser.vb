@@ -21,11 +21,7 @@ Namespace AxSHDocVw
         ''' <summary>Stato dell'ActiveX: il sostituto non ne ha bisogno e lo conserva soltanto.</summary>
         Public Property OcxState As AxHost.State
 
-        ''' <summary>Percorso dell'ultimo file mostrato.</summary>
-        Public ReadOnly Property LocationURL As String = ""
-
         Public Sub Navigate(ByVal url As String)
-            _LocationURL = url
             Dim content As String = IO.File.ReadAllText(url)
             If Regex.IsMatch(content, "<\s*(html|body|table|div|p|br)\b", RegexOptions.IgnoreCase) Then
                 content = Regex.Replace(content, "<(script|style)\b.*?</\1\s*>", "", RegexOptions.IgnoreCase Or RegexOptions.Singleline)

@@ -14,10 +14,9 @@ Namespace Microsoft.VisualBasic.PowerPacks
         Public Property X2 As Integer
         Public Property Y1 As Integer
         Public Property Y2 As Integer
-        Public Property BorderColor As Color = SystemColors.WindowText
 
         Public Overrides Sub Draw(ByVal g As Graphics)
-            Using p As New Pen(BorderColor)
+            Using p As New Pen(SystemColors.WindowText)
                 g.DrawLine(p, X1, Y1, X2, Y2)
             End Using
         End Sub

@@ -37,6 +37,22 @@ Public Class GestAmbienteTests
     End Function
 
     ''' <summary>
+    ''' Runs body on a runner in a program domain whose client reaches the service stand-in, started here on a free
+    ''' port; the domain and the stand-in are ended afterwards.
+    ''' </summary>
+    Friend Shared Function WithProgram(Of TRunner, TResult)(ByVal body As Func(Of TRunner, TResult)) As TResult
+        Dim address As String = "http://127.0.0.1:" & FreePort() & "/CaratteristicheContributive"
+        Dim host = ServiceStandIn.Program.Avvia(address)
+        Dim domain = ProgramDomain(address)
+        Try
+            Return body(Runner(Of TRunner)(domain))
+        Finally
+            AppDomain.Unload(domain)
+            host.Close()
+        End Try
+    End Function
+
+    ''' <summary>
     ''' Code run in the program's domain. Under Mono, System.Web's HttpRuntime (touched by FENVIRIO's ResolveFileUrl in
     ''' phase 3) puts its own configuration system in place, which in a non-default AppDomain no longer reads the
     ''' domain's configuration file: it is started here and the domain's own system put back.
@@ -79,21 +95,13 @@ Public Class GestAmbienteTests
 
     <Fact>
     Public Sub InitFetchesTheCollectionsAndGivesTheReleasedVersion()
-        Dim address As String = "http://127.0.0.1:" & FreePort() & "/CaratteristicheContributive"
-        Dim host = ServiceStandIn.Program.Avvia(address)
-        Dim domain = ProgramDomain(address)
-        Try
-            Dim r = Runner(Of AmbienteRunner)(domain).Init()
-            Dim index = XElement.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Collezioni", "Controlli", "Index.xml"))
-            Assert.Equal("True", r(0))
-            Assert.Equal(index.Element("Versione").Element("VersSFTW").Value, r(1))
-            Assert.Equal({"True", "True"}, {r(2), r(3)})
-            Assert.Equal(Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Collezioni", "Controlli", "XSLT")).Length.ToString(), r(4))
-            Assert.Equal("False", r(5))
-        Finally
-            AppDomain.Unload(domain)
-            host.Close()
-        End Try
+        Dim r = WithProgram(Function(runner As AmbienteRunner) runner.Init())
+        Dim index = XElement.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Collezioni", "Controlli", "Index.xml"))
+        Assert.Equal("True", r(0))
+        Assert.Equal(index.Element("Versione").Element("VersSFTW").Value, r(1))
+        Assert.Equal({"True", "True"}, {r(2), r(3)})
+        Assert.Equal(Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Collezioni", "Controlli", "XSLT")).Length.ToString(), r(4))
+        Assert.Equal("False", r(5))
     End Sub
 
     <Fact>

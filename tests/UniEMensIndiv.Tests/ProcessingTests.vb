@@ -80,16 +80,7 @@ Public Class ProcessingTests
 
     ''' <summary>Runs each file in one program domain against the stand-in on a free port.</summary>
     Private Shared Function Runs(ParamArray files As Tuple(Of String, String(), String())()) As List(Of Dictionary(Of String, String))
-        Dim address As String = "http://127.0.0.1:" & GestAmbienteTests.FreePort() & "/CaratteristicheContributive"
-        Dim host = ServiceStandIn.Program.Avvia(address)
-        Dim domain = GestAmbienteTests.ProgramDomain(address)
-        Try
-            Dim runner = GestAmbienteTests.Runner(Of ProcessingRunner)(domain)
-            Return files.Select(Function(t) runner.Run(Esempio(t.Item1), t.Item2, t.Item3)).ToList()
-        Finally
-            AppDomain.Unload(domain)
-            host.Close()
-        End Try
+        Return GestAmbienteTests.WithProgram(Function(runner As ProcessingRunner) files.Select(Function(t) runner.Run(Esempio(t.Item1), t.Item2, t.Item3)).ToList())
     End Function
 
     Private Shared Function Ok(ByVal file As String, ParamArray buttons As String()) As Tuple(Of String, String(), String())

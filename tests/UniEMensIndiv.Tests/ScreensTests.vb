@@ -98,15 +98,7 @@ Public Class ScreensTests
     End Function
 
     Private Shared Function Run(ByVal inputFile As String, ByVal validazione As Boolean, ByVal buttons As String(), ParamArray dialogButtons As String()) As Dictionary(Of String, String)
-        Dim address As String = "http://127.0.0.1:" & GestAmbienteTests.FreePort() & "/CaratteristicheContributive"
-        Dim host = ServiceStandIn.Program.Avvia(address)
-        Dim domain = GestAmbienteTests.ProgramDomain(address)
-        Try
-            Return GestAmbienteTests.Runner(Of ScreensRunner)(domain).Run(inputFile, validazione, buttons, dialogButtons)
-        Finally
-            AppDomain.Unload(domain)
-            host.Close()
-        End Try
+        Return GestAmbienteTests.WithProgram(Function(runner As ScreensRunner) runner.Run(inputFile, validazione, buttons, dialogButtons))
     End Function
 
     ' a second position, whose Matricola the service does not know

@@ -141,35 +141,22 @@ Public Class TransmissionTests
 
     <Fact>
     Public Sub RitornoWarnsWhileTheUniEMIsUnsaved_NoStays_YesGoesBack()
-        Dim address As String = "http://127.0.0.1:" & GestAmbienteTests.FreePort() & "/CaratteristicheContributive"
-        Dim host = ServiceStandIn.Program.Avvia(address)
-        Dim domain = GestAmbienteTests.ProgramDomain(address)
-        Try
-            Dim r = GestAmbienteTests.Runner(Of TransmissionRunner)(domain).RitornoSenzaSalvare(Esempio("Esempio_Valido.xml"))
-            Assert.Contains("non è stato ancora salvato", r(0))
-            Assert.Equal(2, r(0).Split("|"c).Length)
-            Assert.Equal({"True", "False"}, {r(1), r(2)})
-        Finally
-            AppDomain.Unload(domain)
-            host.Close()
-        End Try
+        Dim r = GestAmbienteTests.WithProgram(Function(runner As TransmissionRunner) runner.RitornoSenzaSalvare(Esempio("Esempio_Valido.xml")))
+        Assert.Contains("non è stato ancora salvato", r(0))
+        Assert.Equal(2, r(0).Split("|"c).Length)
+        Assert.Equal({"True", "False"}, {r(1), r(2)})
     End Sub
 
     <Fact>
     Public Sub RestartDatIsTakenUpWithItsFileAndModeAndDeleted()
-        Dim address As String = "http://127.0.0.1:" & GestAmbienteTests.FreePort() & "/CaratteristicheContributive"
-        Dim host = ServiceStandIn.Program.Avvia(address)
-        Dim domain = GestAmbienteTests.ProgramDomain(address)
+        Dim input = Path.Combine(Path.GetTempPath(), "Riavvio" & Guid.NewGuid().ToString("N").Substring(0, 6) & ".xml")
+        File.Copy(Esempio("Esempio_Valido.xml"), input)
         Try
-            Dim input = Path.Combine(Path.GetTempPath(), "Riavvio" & Guid.NewGuid().ToString("N").Substring(0, 6) & ".xml")
-            File.Copy(Esempio("Esempio_Valido.xml"), input)
-            Dim r = GestAmbienteTests.Runner(Of TransmissionRunner)(domain).Restart(input, 0)
+            Dim r = GestAmbienteTests.WithProgram(Function(runner As TransmissionRunner) runner.Restart(input, 0))
             Assert.Equal({"False", input, "False"}, r.Take(3).ToArray())
             ' The version gate stays closed here (no protected version is configured): the replay stops at it.
             Assert.Equal("", r(3))
         Finally
-            AppDomain.Unload(domain)
-            host.Close()
             File.Delete("restart.dat")
         End Try
     End Sub
@@ -180,42 +167,37 @@ Public Class TransmissionTests
 
     <Fact>
     Public Sub ValidaMakesTheUniEMThatTheDistintaVerifiesAndDecodes()
-        Dim address As String = "http://127.0.0.1:" & GestAmbienteTests.FreePort() & "/CaratteristicheContributive"
-        Dim host = ServiceStandIn.Program.Avvia(address)
-        Dim domain = GestAmbienteTests.ProgramDomain(address)
-        Try
-            Dim input = Path.Combine(Path.GetTempPath(), "Denuncia" & Guid.NewGuid().ToString("N").Substring(0, 6) & ".xml")
-            File.Copy(Esempio("Esempio_Valido.xml"), input)
-            Dim r = GestAmbienteTests.Runner(Of TransmissionRunner)(domain)
-            Dim made = r.Valida(input)
-            Dim uniem = made.Single(Function(f) f.Contains("output") AndAlso f.Contains("_Ricevuta_OK_"))
-            Assert.Contains(made, Function(f) f.Contains("backup") AndAlso Path.GetFileName(f) = Path.GetFileName(uniem))
+        GestAmbienteTests.WithProgram(
+            Function(r As TransmissionRunner)
+                Dim input = Path.Combine(Path.GetTempPath(), "Denuncia" & Guid.NewGuid().ToString("N").Substring(0, 6) & ".xml")
+                File.Copy(Esempio("Esempio_Valido.xml"), input)
+                Dim made = r.Valida(input)
+                Dim uniem = made.Single(Function(f) f.Contains("output") AndAlso f.Contains("_Ricevuta_OK_"))
+                Assert.Contains(made, Function(f) f.Contains("backup") AndAlso Path.GetFileName(f) = Path.GetFileName(uniem))
 
-            ' the distinta opens it: signature verified, body decrypted and decoded, LogDistinta page shown
-            Dim shown = r.Distinta(uniem, False)
-            Assert.Contains("Alfa Meccanica srl", shown(0))
-            Assert.Contains("BNCLRA85M41F205C", shown(0))
+                ' the distinta opens it: signature verified, body decrypted and decoded, LogDistinta page shown
+                Dim shown = r.Distinta(uniem, False)
+                Assert.Contains("Alfa Meccanica srl", shown(0))
+                Assert.Contains("BNCLRA85M41F205C", shown(0))
 
-            ' one byte of the encrypted entry changed: the signature no longer matches and the file is refused
-            Dim entries = PlainLogger.ZipHelper.Unzip(uniem)
-            Dim cry = entries.Single(Function(e) e.FileName.EndsWith("cry")).Stream
-            Dim bytes = CType(cry, MemoryStream).ToArray()
-            bytes(bytes.Length \ 2) = bytes(bytes.Length \ 2) Xor CByte(1)
-            entries.Single(Function(e) e.FileName.EndsWith("cry")).Stream = New MemoryStream(bytes)
-            Dim altered = Path.Combine(Path.GetTempPath(), Path.GetFileName(uniem))
-            File.WriteAllBytes(altered, PlainLogger.ZipHelper.Zip(entries).ToArray())
-            Dim refused = r.Distinta(altered, False)
-            Assert.Equal("", refused(0))
-            Assert.Contains("File non prodotto con il software di controllo", refused(1))
+                ' one byte of the encrypted entry changed: the signature no longer matches and the file is refused
+                Dim entries = PlainLogger.ZipHelper.Unzip(uniem)
+                Dim cry = entries.Single(Function(e) e.FileName.EndsWith("cry")).Stream
+                Dim bytes = CType(cry, MemoryStream).ToArray()
+                bytes(bytes.Length \ 2) = bytes(bytes.Length \ 2) Xor CByte(1)
+                entries.Single(Function(e) e.FileName.EndsWith("cry")).Stream = New MemoryStream(bytes)
+                Dim altered = Path.Combine(Path.GetTempPath(), Path.GetFileName(uniem))
+                File.WriteAllBytes(altered, PlainLogger.ZipHelper.Zip(entries).ToArray())
+                Dim refused = r.Distinta(altered, False)
+                Assert.Equal("", refused(0))
+                Assert.Contains("File non prodotto con il software di controllo", refused(1))
 
-            ' with the old-format box the file goes the SignClass/CryptClass way, whose signature it does not carry
-            Dim oldWay = r.Distinta(uniem, True)
-            Assert.Equal("", oldWay(0))
-            Assert.Contains("File non prodotto con il software di controllo", oldWay(1))
-        Finally
-            AppDomain.Unload(domain)
-            host.Close()
-        End Try
+                ' with the old-format box the file goes the SignClass/CryptClass way, whose signature it does not carry
+                Dim oldWay = r.Distinta(uniem, True)
+                Assert.Equal("", oldWay(0))
+                Assert.Contains("File non prodotto con il software di controllo", oldWay(1))
+                Return True
+            End Function)
     End Sub
 
 End Class
