@@ -304,10 +304,10 @@ namespace PlainLogger {
             {
                 int tryCounter = 0;
                 // Regenerating the name from DateTime.Now only changes it once the formatted time
-                // changes. With a coarse suffix format, every retry can produce the same name
-                // until the limit is reached. A limit of zero or less never equals the counter, so
-                // the loop may spin until the clock moves on.
+                // changes, so each retry first waits the write retry delay. A limit of zero or
+                // less never equals the counter, so the loop then waits until the clock moves on.
                 while (File.Exists(_prevFileName)) {
+                    Thread.Sleep(_logWriteRetryDelay);
                     _prevFileName = Path.Combine(Application.StartupPath, String.Format(_previousLogFileNameMask,DateTime.Now.ToString(_previousLogFileNameSuffixFormat)));
                     tryCounter++;
                     if (tryCounter == _prevFileRenameTryLimit)
