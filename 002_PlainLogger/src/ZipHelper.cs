@@ -58,7 +58,7 @@ namespace PlainLogger {
 
                         string lastName = null;
                         // Only "\" is searched for, so a name such as "a/b.txt" keeps its slash
-                        // and resolves into a subfolder that is not created here.
+                        // and resolves into a subfolder, which is created before writing.
                         int lastIndex = entry.Name.LastIndexOf(@"\");
 
                         if (lastIndex < 0)
@@ -67,15 +67,15 @@ namespace PlainLogger {
                             lastName = entry.Name.Substring(lastIndex + 1);
 
                         string fileName = GetPathInsideFolder(outFolderPath, lastName);
+                        Directory.CreateDirectory(Path.GetDirectoryName(fileName));
                         using (FileStream streamWriter = File.Create(fileName)) {
 
                             long size = entry.Size;
-                            // An entry with unknown size reports -1, and this allocation then
-                            // throws. Entries larger than int.MaxValue cannot be allocated here
-                            // either, before the streaming branch is ever reached.
-                            byte[] data = new byte[size];
+                            // An entry with unknown size reports -1; such entries and those larger
+                            // than int.MaxValue are copied through the streaming branch.
+                            byte[] data = null;
 
-                            if (size > int.MaxValue) {
+                            if (size < 0 || size > int.MaxValue) {
 
                                 data = new byte[4096];
                                 int bytesRead;
@@ -83,10 +83,13 @@ namespace PlainLogger {
                                     streamWriter.Write(data, 0, bytesRead);
                             } else {
                                 data = new byte[size];
-                                // A single Read may return fewer bytes than requested, yet the
-                                // full buffer is written anyway.
-                                zipInStream.Read(data, 0, data.Length);
-                                streamWriter.Write(data, 0, (int)size);
+                                // A single Read may return fewer bytes than requested, so reading
+                                // continues until the buffer is full or the entry ends.
+                                int offset = 0;
+                                int readCount;
+                                while (offset < data.Length && (readCount = zipInStream.Read(data, offset, data.Length - offset)) > 0)
+                                    offset += readCount;
+                                streamWriter.Write(data, 0, offset);
                             }
                         }
                     }
@@ -149,7 +152,7 @@ namespace PlainLogger {
 
             // The source stream is closed on return; the returned entries are copies in memory, so
             // they stay readable afterwards.
-            using (FileStream fs = new FileStream(sourceFilePath, FileMode.Open)) {
+            using (FileStream fs = new FileStream(sourceFilePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)) {
                 return Unzip(fs);
             }
         }
@@ -230,9 +233,8 @@ namespace PlainLogger {
             if (String.IsNullOrEmpty(outFilePath))
                 throw new ArgumentNullException("drainFilePath");
 
-            // OpenWrite does not truncate an existing file, so a longer old file keeps trailing
-            // bytes after the new archive.
-            using (Stream fsIn = File.OpenWrite(outFilePath)) {
+            // Create truncates an existing file, so no old bytes remain after the new archive.
+            using (Stream fsIn = File.Create(outFilePath)) {
                 using (ZipOutputStream zipOut = new ZipOutputStream(fsIn)) {
 
                     FileInfo info = new FileInfo(sourceFilePath);
@@ -252,10 +254,13 @@ namespace PlainLogger {
                         }
                         else {
                             contents = new byte[streamReader.Length];
-                            // As with extraction, a short Read leaves zeros that are still written
-                            // as content.
-                            streamReader.Read(contents, 0, contents.Length);
-                            zipOut.Write(contents, 0, (int)streamReader.Length);
+                            // As with extraction, reading continues until the buffer is full or
+                            // the file ends.
+                            int offset = 0;
+                            int readCount;
+                            while (offset < contents.Length && (readCount = streamReader.Read(contents, offset, contents.Length - offset)) > 0)
+                                offset += readCount;
+                            zipOut.Write(contents, 0, offset);
                         }
                     }
                     zipOut.CloseEntry();
@@ -398,7 +403,7 @@ namespace PlainLogger {
             if (String.IsNullOrEmpty(sourceFilePath))
                 throw new ArgumentException("sourceFilePath");
 
-            using (FileStream fs = new FileStream(sourceFilePath, FileMode.Open)) {
+            using (FileStream fs = new FileStream(sourceFilePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)) {
                 FileInfo file = new FileInfo(sourceFilePath);
                 return Zip(fs, file.Name);
             }

@@ -95,6 +95,26 @@ Public Class PlainLoggerTests
     End Sub
 
     <Fact>
+    Public Sub UnzipToFolderWritesStreamedEntriesIntoSubfolders()
+        Dim tmp = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "zu_" & Guid.NewGuid().ToString("N"))).FullName
+        Try
+            ' written through a stream that cannot seek, the entry is read back with an unknown size (-1)
+            Dim b64 As New MemoryStream
+            Using zipOut As New ICSharpCode.SharpZipLib.Zip.ZipOutputStream(New System.Security.Cryptography.CryptoStream(b64,
+                    New System.Security.Cryptography.ToBase64Transform(), System.Security.Cryptography.CryptoStreamMode.Write))
+                zipOut.PutNextEntry(New ICSharpCode.SharpZipLib.Zip.ZipEntry("sub/a.txt"))
+                Dim data = Text.Encoding.UTF8.GetBytes("streamed")
+                zipOut.Write(data, 0, data.Length)
+            End Using
+            File.WriteAllBytes(Path.Combine(tmp, "s.zip"), Convert.FromBase64String(Text.Encoding.ASCII.GetString(b64.ToArray())))
+            ZipHelper.Unzip(Path.Combine(tmp, "s.zip"), Path.Combine(tmp, "out"))
+            Assert.Equal("streamed", File.ReadAllText(Path.Combine(tmp, "out", "sub", "a.txt")))
+        Finally
+            Directory.Delete(tmp, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub UnzipRefusesEntryOutsideTheTargetFolder()
         Dim tmp = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "zs_" & Guid.NewGuid().ToString("N"))).FullName
         Try
