@@ -63,6 +63,7 @@ namespace Utilities
                     txtwriter = null;
                 }
                 GC.SuppressFinalize(this);
+                throw;
             }
         }
 

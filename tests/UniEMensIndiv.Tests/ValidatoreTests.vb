@@ -50,6 +50,11 @@ Public Class ValidatoreTests
         Check(Function(f, w) New Utilities.Validatore(Xsd).Validate(New MemoryStream(File.ReadAllBytes(f)), w))
     End Sub
 
+    <Fact>
+    Public Sub UtilitiesValidatoreRefusesAMissingSchema()
+        Assert.ThrowsAny(Of IOException)(Function() New Utilities.Validatore(Path.Combine(Dir, "missing.xsd")))
+    End Sub
+
     Private Function Stylesheet(body As String) As String
         Dim p = Path.Combine(Dir, "t.xslt")
         File.WriteAllText(p, "<xsl:stylesheet version='1.0' xmlns:xsl='http://www.w3.org/1999/XSL/Transform' xmlns:ext='urn:INPSExtObjects' exclude-result-prefixes='ext'>" &
