@@ -48,8 +48,8 @@ Public Class Index
         End If
         lblVers.TextAlign = ContentAlignment.BottomCenter
 
-        ' Date key with no zero padding: 5 March 2024 gives "202435". It is compared at 500 to
-        ' decide whether the environment must be initialised again.
+        ' Date key with no zero padding: 5 March 2024 gives "202435". It is compared in
+        ' btnElabora_Click to decide whether the environment must be initialised again.
         m_Data = Now.Year & Now.Month & Now.Day
         ' Replays a saved run: the input file and mode come from restart.dat, then the same steps
         ' a user would click are run in order.
@@ -126,7 +126,7 @@ Public Class Index
         lblMsgErr.Text = ""
         pnlFineElab.Visible = False
 
-        ' Initialisation also sets FilesManager.Versione_Software, which the version check at 514
+        ' Initialisation also sets FilesManager.Versione_Software, which the version check below
         ' reads.
         If Not m_bComponentiInizializzati Then
             objAmbiente = New GestAmbiente
