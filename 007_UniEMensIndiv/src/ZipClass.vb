@@ -1,5 +1,5 @@
-Imports ICSharpCode.SharpZipLib.INPSZip
-Imports ICSharpCode.SharpZipLib.Checksums
+Imports ICSharpCode.SharpZipLib.Zip
+Imports ICSharpCode.SharpZipLib.Checksum
 
 ''' <summary>
 ''' Packs files into a zip with SharpZipLib and extracts one entry to a file or a stream. Every
