@@ -126,7 +126,7 @@ Partial Public Class GestUniEMensIndiv
                 mform.visible = False
             End If
             ' State 0 is drawn before the checks. State 1 or 2 replaces it once they finish.
-            DisplayFase(FaseEsecutivaEnum.Phase0_PreElaborazione, 0)
+            DisplayFase(FaseEsecutivaEnum.Phase0_PreElaborazione, FasesEsecutiveStateEnum.Started)
 
             ' m_IsEMens chooses which index file must exist.
             If Not m_IsEMens Then
@@ -173,9 +173,9 @@ Partial Public Class GestUniEMensIndiv
             FilesManager.ClearWorkingFiles()
 
             If esito Then
-                DisplayFase(FaseEsecutivaEnum.Phase0_PreElaborazione, 1)
+                DisplayFase(FaseEsecutivaEnum.Phase0_PreElaborazione, FasesEsecutiveStateEnum.Passed)
             Else
-                DisplayFase(FaseEsecutivaEnum.Phase0_PreElaborazione, 2)
+                DisplayFase(FaseEsecutivaEnum.Phase0_PreElaborazione, FasesEsecutiveStateEnum.Failed)
 
             End If
             ' Blocks until the dialog is closed.
@@ -194,7 +194,7 @@ Partial Public Class GestUniEMensIndiv
                 ' Err is filled from the caught exception. Its description becomes the text that
                 ' phase 0 state 2 puts in lblMSG.
                 m_MsgERR = Err.Description
-                DisplayFase(FaseEsecutivaEnum.Phase0_PreElaborazione, 2)
+                DisplayFase(FaseEsecutivaEnum.Phase0_PreElaborazione, FasesEsecutiveStateEnum.Failed)
                 Me.Visible = False
 
                 ' ShowDialog throws for a form that is already visible, so the form is hidden

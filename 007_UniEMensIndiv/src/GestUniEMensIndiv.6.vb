@@ -459,7 +459,7 @@ Partial Public Class GestUniEMensIndiv
 
         Log.Text = "INPS - UNIEMENS Individuale     Visualizzazione errori presenti nel file " & File_UNIEMENSInputFilePath
 
-        Log.Display(File_LOGPath, 1, False, IsEMens, "")
+        Log.Display(File_LOGPath, cstFaseValidazione, False, IsEMens, "")
         If Not Log Is Nothing Then
             Log.Dispose()
         End If
@@ -576,7 +576,7 @@ Partial Public Class GestUniEMensIndiv
                             m_Gravita = 3
                             btn_ctrl1.Visible = False
                             btn_Gest1.Visible = False
-                            DisplayFase(FaseEsecutivaEnum.Phase3_ControlliEstesi, 2)
+                            DisplayFase(FaseEsecutivaEnum.Phase3_ControlliEstesi, FasesEsecutiveStateEnum.Failed)
                     End Select
                 End If
         End Select
@@ -591,7 +591,7 @@ Partial Public Class GestUniEMensIndiv
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         Log.Text = "INPS - UNIEMENS Individuale     Visualizzazione errori presenti nel file " & File_UNIEMENSInputFilePath
         Me.Visible = False
-        Log.Display(File_LOGPath, 3, False, IsEMens, "")
+        Log.Display(File_LOGPath, cstFaseControlli, False, IsEMens, "")
         If Not Log Is Nothing Then
             Log.Dispose()
         End If
@@ -604,7 +604,7 @@ Partial Public Class GestUniEMensIndiv
         Log = New Log()
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         Log.Text = "INPS  - UNIEMENS Individuale       Distinta del contenuto del file  " & File_FileToTransmitPath
-        Log.Display(File_CheckControlliEstesiPath, 2, False, IsEMens, "")
+        Log.Display(File_CheckControlliEstesiPath, cstFaseDistinta, False, IsEMens, "")
         If Not Log Is Nothing Then
             Log = Nothing
         End If
