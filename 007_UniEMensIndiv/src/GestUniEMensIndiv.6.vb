@@ -129,7 +129,7 @@ Partial Public Class GestUniEMensIndiv
 
                         ' The signature is computed over the encrypted stream, not over the plain
                         ' receipt, so the .sgn entry always matches the .cry entry.
-                        FileToTransmitSgn = SignHelper.ExecuteSign(CType(FileToTransmitEncriptMem, System.IO.Stream))
+                        FileToTransmitSgn = SignHelper.ExecuteSign(FileToTransmitEncriptMem)
 
                         If Not FileToTransmitSgn Is Nothing Then
                             filesign = New StreamFile
@@ -140,12 +140,12 @@ Partial Public Class GestUniEMensIndiv
                             ' "C:\out\R1.zip" gives "R1.cry" here and "R1.sgn" below, added in
                             ' that order.
                             fileEncript.FileName = IO.Path.GetFileNameWithoutExtension(fRicevutaZIP) & ".cry"
-                            fileEncript.Stream = CType(FileToTransmitEncriptMem, System.IO.Stream)
+                            fileEncript.Stream = FileToTransmitEncriptMem
                             ' Both streams are rewound so the zip reads each from its first byte.
                             fileEncript.Stream.Position = 0
 
                             filesign.FileName = IO.Path.GetFileNameWithoutExtension(fRicevutaZIP) & ".sgn"
-                            filesign.Stream = CType(FileToTransmitSgn, System.IO.Stream)
+                            filesign.Stream = FileToTransmitSgn
                             filesign.Stream.Position = 0
 
                             listFile.Add(fileEncript)

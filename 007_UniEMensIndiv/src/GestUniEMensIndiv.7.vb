@@ -56,7 +56,7 @@ Partial Public Class GestUniEMensIndiv
         Try
             'Attenzione: il troncamento potrebbe generare una "perdita" forse impercettibile
             'su un singolo campo, ma in fase di quadratura potrebbe sballare anche di 1 centesimo.
-            Dim truncVal As Object = Truncate(CDbl(val) * 100) / 100
+            Dim truncVal As Object = Truncate(val * 100) / 100
 
             Dim MyCI As System.Globalization.CultureInfo = New System.Globalization.CultureInfo("it-IT")
             ' Truncates rather than rounds, toward zero, and uses the Italian comma separator:
