@@ -71,19 +71,19 @@ Public Class Utility
     ''' </summary>
     Private Function Verify(ByVal streams As List(Of StreamFile)) As Boolean
         PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, String.Format("Inizio metodo"))
-        Dim signStream As System.IO.Stream = Nothing, signedStream As System.IO.Stream = Nothing, rc As Boolean = False
+        Dim cryStream As System.IO.Stream = Nothing, sgnStream As System.IO.Stream = Nothing, rc As Boolean = False
         If streams IsNot Nothing And streams.Count > 0 Then
-            Dim sign As StreamFile = streams.Find(Function(w) w.FileName.EndsWith("cry"))
-            Dim signed As StreamFile = streams.Find(Function(w) w.FileName.EndsWith("sgn"))
-            If sign IsNot Nothing Then
-                signStream = sign.Stream
+            Dim cryEntry As StreamFile = streams.Find(Function(w) w.FileName.EndsWith("cry"))
+            Dim sgnEntry As StreamFile = streams.Find(Function(w) w.FileName.EndsWith("sgn"))
+            If cryEntry IsNot Nothing Then
+                cryStream = cryEntry.Stream
             End If
-            If signed IsNot Nothing Then
-                signedStream = signed.Stream
+            If sgnEntry IsNot Nothing Then
+                sgnStream = sgnEntry.Stream
             End If
         End If
-        If signStream IsNot Nothing And signedStream IsNot Nothing Then
-            rc = Utilities.SignHelper.Verify(signStream, signedStream)
+        If cryStream IsNot Nothing And sgnStream IsNot Nothing Then
+            rc = Utilities.SignHelper.Verify(cryStream, sgnStream)
         End If
         PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, String.Format("Fine metodo (rc={0})", rc))
         Return rc
@@ -95,21 +95,21 @@ Public Class Utility
     ''' </summary>
     Private Function VerifyOldFormat(ByVal streams As List(Of StreamFile)) As Boolean
         PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, String.Format("Inizio metodo"))
-        Dim signStream As System.IO.Stream = Nothing, signedStream As System.IO.Stream = Nothing, rc As Boolean = False
+        Dim cryStream As System.IO.Stream = Nothing, sgnStream As System.IO.Stream = Nothing, rc As Boolean = False
         If streams IsNot Nothing And streams.Count > 0 Then
-            Dim sign As StreamFile = streams.Find(Function(w) w.FileName.EndsWith("cry"))
-            Dim signed As StreamFile = streams.Find(Function(w) w.FileName.EndsWith("sgn"))
-            If sign IsNot Nothing Then
-                signStream = sign.Stream
+            Dim cryEntry As StreamFile = streams.Find(Function(w) w.FileName.EndsWith("cry"))
+            Dim sgnEntry As StreamFile = streams.Find(Function(w) w.FileName.EndsWith("sgn"))
+            If cryEntry IsNot Nothing Then
+                cryStream = cryEntry.Stream
             End If
-            If signed IsNot Nothing Then
-                signedStream = signed.Stream
+            If sgnEntry IsNot Nothing Then
+                sgnStream = sgnEntry.Stream
             End If
 
         End If
-        If signStream IsNot Nothing And signedStream IsNot Nothing Then
+        If cryStream IsNot Nothing And sgnStream IsNot Nothing Then
             Dim sc As New SignClass()
-            rc = sc.VerifySign(signStream, signedStream)
+            rc = sc.VerifySign(cryStream, sgnStream)
         End If
         PlainLogger.PlainLogger.Log(LOG_LEVEL.INFO, String.Format("Fine metodo (rc={0})", rc))
         Return rc
@@ -164,17 +164,17 @@ Public Class Utility
             If streams IsNot Nothing And streams.Count > 0 AndAlso Verify(streams) Then
                 For Each entry In streams
                     If entry.FileName.EndsWith("cry") Then
-                        Dim Surverystream = entry.Stream
-                        If Surverystream Is Nothing Then
+                        Dim cryStream = entry.Stream
+                        If cryStream Is Nothing Then
                             Exit For
                         End If
                         ' The stream is rewound so that decryption starts at the beginning,
                         ' wherever the earlier read left it.
-                        Surverystream.Position = 0
+                        cryStream.Position = 0
 
                         Using Cry As Utilities.CryptoHelper = New Utilities.CryptoHelper()
                             Dim resultdec As Byte()
-                            Using resultsrmDec As System.IO.Stream = Cry.Decrypt(Surverystream, resultdec)
+                            Using resultsrmDec As System.IO.Stream = Cry.Decrypt(cryStream, resultdec)
                                 resultsrmDec.Seek(0, SeekOrigin.Begin)
 
                                 resultsrmDec.Seek(0, SeekOrigin.Begin)
@@ -314,15 +314,15 @@ Public Class Utility
             If streams IsNot Nothing And streams.Count > 0 AndAlso VerifyOldFormat(streams) Then
                 For Each entry In streams
                     If entry.FileName.EndsWith("cry") Then
-                        Dim Surverystream = entry.Stream
-                        If Surverystream Is Nothing Then
+                        Dim cryStream = entry.Stream
+                        If cryStream Is Nothing Then
                             Exit For
                         End If
-                        Surverystream.Position = 0
+                        cryStream.Position = 0
 
                         Dim Cry As New CryptClass()
                         Dim outfile As New System.IO.MemoryStream
-                        Cry.ExecuteDecrypt(Surverystream, outfile)
+                        Cry.ExecuteDecrypt(cryStream, outfile)
                         Dim bytesCryDec(outfile.Length - 1) As Byte
                         outfile.Seek(0, IO.SeekOrigin.Begin)
                         outfile.Read(bytesCryDec, 0, outfile.Length)
