@@ -114,7 +114,7 @@ Namespace ExtServices.CarContrEMens
 
             Dim bEsito As Boolean
             Dim serviceResponsePath As String = ""
-            Dim AAA As System.Data.DataSet
+            Dim dsErrori As System.Data.DataSet
 
             bEsito = CaricaFileCarContr(inputFilePath, serviceResponsePath)
 
@@ -128,9 +128,9 @@ Namespace ExtServices.CarContrEMens
             If Not bEsito Then
                 ' Lists the workers in nomefileCC that still lack CSC and saves them to
                 ' CCErrorResponsePath.
-                AAA = GetDataSetErrori(nomefileCC)
+                dsErrori = GetDataSetErrori(nomefileCC)
 
-                SaveDataSetNodiAssenti(AAA, CCErrorResponsePath)
+                SaveDataSetNodiAssenti(dsErrori, CCErrorResponsePath)
             End If
 
             PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, String.Format("Fine metodo (esito={0}, nomefileCC={1})", bEsito, nomefileCC))
@@ -170,7 +170,7 @@ Namespace ExtServices.CarContrEMens
 
             Dim AnnoMeseDenuncia As String
             Dim Matricola As String
-            Dim AMD As String
+            Dim Anno As String
             Dim MM As String
 
             table_Errori = New DataTable
@@ -190,11 +190,11 @@ Namespace ExtServices.CarContrEMens
 
                 If Not Matricola = "" And Not AnnoMeseDenuncia = "" Then
 
-                    AMD = Mid(AnnoMeseDenuncia, 1, 4)
+                    Anno = Mid(AnnoMeseDenuncia, 1, 4)
                     MM = Mid(AnnoMeseDenuncia, 6, 2)
 
                     cells_Errori = table_Errori.Rows
-                    cells_Errori.Add(Matricola, AMD, MM)
+                    cells_Errori.Add(Matricola, Anno, MM)
 
                 End If
 
