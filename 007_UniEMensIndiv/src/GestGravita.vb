@@ -325,7 +325,7 @@ Public Class GestGravita
         Dim errNode As XmlNode
         Dim errNodeList As XmlNodeList
         Dim forzNode As XmlNode
-        Dim forzExists As Boolean
+        Dim forzNuovo As Boolean
         Dim xpathErrNode As String
         Dim CFLavoratore As String = ""
         Dim Matricola As String = ""
@@ -434,14 +434,14 @@ Public Class GestGravita
                         'Nel caso occorre crearlo
                         xpathForzature = "Forzature"
                         forzNode = DenNode.SelectSingleNode(xpathForzature)
-                        forzExists = False
-                        ' forzExists is True only when the Forzature element has just been created
+                        forzNuovo = False
+                        ' forzNuovo is True only when the Forzature element has just been created
                         ' and still needs attaching. An existing Forzature, from the input file or
                         ' from an earlier key, is extended in place, and the new codes follow the
                         ' old ones.
                         If DenNode.SelectSingleNode(xpathForzature) Is Nothing Then
                             forzNode = Doc.CreateNode(XmlNodeType.Element, "", "Forzature", "")
-                            forzExists = True
+                            forzNuovo = True
                         End If
                         For Each codiceErrore In keyDen.CodiciErrore
                             'Aggiungiamo il nodo contenente l'errore della forzatura
@@ -451,7 +451,7 @@ Public Class GestGravita
                         Next codiceErrore
                         ' A newly created Forzature goes in as the first child of the declaration,
                         ' ahead of its data elements.
-                        If forzExists = True Then
+                        If forzNuovo = True Then
                             'Appendiamo il nodo Forzatura
                             DenNode.InsertBefore(forzNode, DenNode.FirstChild)
                         End If
@@ -471,10 +471,10 @@ Public Class GestGravita
                         'Nel caso occorre crearlo
                         xpathForzature = "Forzature"
                         forzNode = DenNode.SelectSingleNode(xpathForzature)
-                        forzExists = False
+                        forzNuovo = False
                         If DenNode.SelectSingleNode(xpathForzature) Is Nothing Then
                             forzNode = Doc.CreateNode(XmlNodeType.Element, "", "Forzature", "")
-                            forzExists = True
+                            forzNuovo = True
                         End If
                         For Each codiceErrore In keyDen.CodiciErrore
                             'Aggiungiamo il nodo contenente l'errore della forzatura
@@ -482,7 +482,7 @@ Public Class GestGravita
                             newNode.InnerText = codiceErrore
                             forzNode.AppendChild(newNode)
                         Next codiceErrore
-                        If forzExists = True Then
+                        If forzNuovo = True Then
                             'Appendiamo il nodo Forzatura
                             DenNode.InsertBefore(forzNode, DenNode.FirstChild)
                         End If
@@ -505,10 +505,10 @@ Public Class GestGravita
                         'Nel caso occorre crearlo
                         xpathForzature = "Forzature"
                         forzNode = DenNode.SelectSingleNode(xpathForzature)
-                        forzExists = False
+                        forzNuovo = False
                         If DenNode.SelectSingleNode(xpathForzature) Is Nothing Then
                             forzNode = Doc.CreateNode(XmlNodeType.Element, "", "Forzature", "")
-                            forzExists = True
+                            forzNuovo = True
                         End If
                         For Each codiceErrore In keyDen.CodiciErrore
                             'Aggiungiamo il nodo contenente l'errore della forzatura
@@ -516,7 +516,7 @@ Public Class GestGravita
                             newNode.InnerText = codiceErrore
                             forzNode.AppendChild(newNode)
                         Next codiceErrore
-                        If forzExists = True Then
+                        If forzNuovo = True Then
                             'Appendiamo il nodo Forzatura
                             DenNode.InsertBefore(forzNode, DenNode.FirstChild)
                         End If

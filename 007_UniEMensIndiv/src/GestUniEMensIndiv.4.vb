@@ -328,7 +328,7 @@ Partial Public Class GestUniEMensIndiv
                         Dim esitoPosizioniSportSpet As Boolean = True
                         Dim esitoPosizioniDMAG As Boolean = True
 
-                        Dim seletrStcC As String = String.Empty
+                        Dim selezTrStatC As String = String.Empty
                         Dim selezTrStatC_Ripulito As String = String.Empty
                         Dim output_scc As String = String.Empty
                         Dim file_selezTr_Ripulito As String = String.Empty
@@ -339,13 +339,13 @@ Partial Public Class GestUniEMensIndiv
                             ' one's input: CarContr, then ListaPosPA, then SportSpet, then
                             ' DMAG. Every step runs even if an earlier one failed, and the
                             ' phase passes only if all four succeed.
-                            isSuccesso = CarContrOK(File_ValidatedFilePath, seletrStcC)
+                            isSuccesso = CarContrOK(File_ValidatedFilePath, selezTrStatC)
                         Else
-                            isSuccesso = CarContrEMensOK(File_ValidatedFilePath, seletrStcC)
+                            isSuccesso = CarContrEMensOK(File_ValidatedFilePath, selezTrStatC)
                         End If
 
                         ' ControlloListaPosneg Manager
-                        esitoListaPosPA = ListaPosPA_Oracle_OK(seletrStcC, selezTrStatC_Ripulito)
+                        esitoListaPosPA = ListaPosPA_Oracle_OK(selezTrStatC, selezTrStatC_Ripulito)
 
                         ' ControlloPosizioniSportSpet Manager
                         esitoPosizioniSportSpet = PosizioniSportSpetOK(selezTrStatC_Ripulito, output_scc)

@@ -225,8 +225,8 @@ Public Class Index
     End Sub
 
     ''' <summary>
-    ''' err True means the file passed every check. Returns True only when the processing window was
-    ''' shown.
+    ''' fileValido True means the file passed every check. Returns True only when the processing
+    ''' window was shown.
     ''' </summary>
     Private Function ScegliTipoElaborazione() As Boolean
         ScegliTipoElaborazione = False
@@ -242,37 +242,37 @@ Public Class Index
         Dim codValido As String = ""
         Dim enteValido As String = ""
 
-        Dim err As Boolean = True
+        Dim fileValido As Boolean = True
 
 
         tipofile = System.IO.Path.GetExtension(m_NomeFile)
 
         If tipofile.ToUpper <> ".XML" Then
-            err = False
+            fileValido = False
             lblMsgErr.Text = "Non è stato possibile determinare la tipologia del file: "
             lblMsgErr.Text += tracciato
             pnlFineElab.Visible = True
         End If
 
-        If err Then
+        If fileValido Then
             Dim docUniemens As XDocument
             Try
                 docUniemens = XDocument.Load(m_NomeFile)
                 Dim NS As XNamespace = docUniemens.Root.GetDefaultNamespace()
                 ' Only a default namespace is rejected; a root without xmlns passes.
                 If NS IsNot Nothing AndAlso Not String.IsNullOrEmpty(NS.NamespaceName) Then
-                    err = False
+                    fileValido = False
                     lblMsgErr.Text = "Il file XML non corrisponde al formato ammesso (presenta un namespace di default)"
                     pnlFineElab.Visible = True
                 End If
             Catch ex As Exception
-                err = False
+                fileValido = False
                 lblMsgErr.Text = "Il file non corrisponde al formato ammesso (interpretazione XML fallita)"
                 pnlFineElab.Visible = True
             End Try
 
 
-            If err Then
+            If fileValido Then
 
                 Dim objGestIndiv As GestUniEMensIndiv
 
@@ -307,7 +307,7 @@ Public Class Index
             End If
         End If
         PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.INFO, "Fine metodo")
-        Return err
+        Return fileValido
     End Function
 
     Private Sub btnSceltaEsc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSceltaEsc.Click
