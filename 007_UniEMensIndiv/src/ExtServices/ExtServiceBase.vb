@@ -61,9 +61,7 @@ Namespace ExtServices
                 Dim nav As XPathNavigator = xp.CreateNavigator
                 Dim node As XPathNavigator = nav.SelectSingleNode(nodePath)
 
-                Dim bHasNode = (node IsNot Nothing)
-
-                Return bHasNode
+                Return node IsNot Nothing
 
             Catch
                 ErrorHandler.Handler.Raise(True, Err.Number, "SchemaOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)

@@ -34,8 +34,7 @@ Namespace ExtServices.CarContrExEnpals
         Public Overrides Function HasPosSportSpet(inputFilePath As String) As Boolean
             ' Absolute path, so the node is found only under the root DenunceMensili and its
             ' Azienda element.
-            Dim bHasNode As Boolean = MyBase.HasNode(inputFilePath, "/DenunceMensili/Azienda/PosSportSpet")
-            Return bHasNode
+            Return MyBase.HasNode(inputFilePath, "/DenunceMensili/Azienda/PosSportSpet")
         End Function
 
         ''' <summary>
