@@ -9,5 +9,5 @@ export MONO_IOMAP=all
 standin=$!
 trap 'kill $standin 2>/dev/null' EXIT
 sleep 2
-cd 007_UniEMensIndiv/src/bin/Debug/net48
+cd UniEMensIndiv/bin/Debug/net48
 if [ -n "${DISPLAY:-}" ]; then mono UniEMensIndiv.exe; else xvfb-run -a mono UniEMensIndiv.exe; fi
