@@ -110,7 +110,7 @@ namespace PlainLogger {
         /// <summary>
         /// Formato della data e ora usata come prefisso dei messaggi di log.
         /// </summary>
-        private static string _logPrevixFormat;
+        private static string _logPrefixFormat;
 
         /// <summary>
         /// Numero massimo di tentativi da effettuare in caso di errore di scrittura del file di log.
@@ -209,7 +209,7 @@ namespace PlainLogger {
             _prevFileRenameTryLimit = int.Parse(ConfigurationManager.AppSettings["LogPrevFileRenameTryLimit"]);
             _previousLogStoreFileMask = ConfigurationManager.AppSettings["PreviousLogStoreFileMask"];
             _eventLogCreationWaitingTime = int.Parse(ConfigurationManager.AppSettings["EventLogCreationWaitingTime"]);
-            _logPrevixFormat        = ConfigurationManager.AppSettings["LogPrefixFormat"];
+            _logPrefixFormat        = ConfigurationManager.AppSettings["LogPrefixFormat"];
             _logWriteRetryCountLimit = int.Parse(ConfigurationManager.AppSettings["LogWriteRetryCountLimit"]);
             _logWriteRetryDelay     = int.Parse(ConfigurationManager.AppSettings["LogWriteRetryDelay"]);
             _logLevelMask           = ConfigurationManager.AppSettings["LogMask_IWEX"];
@@ -448,7 +448,7 @@ namespace PlainLogger {
         /// <returns></returns>
         protected static string AddPrefixToLogMsg(LOG_LEVEL lvl, string msg) {            
            
-            string newMsg = DateTime.Now.ToString(_logPrevixFormat) + " > ";
+            string newMsg = DateTime.Now.ToString(_logPrefixFormat) + " > ";
 
             StackTrace st = new StackTrace(); 
             //prendo  il chiamante al livello 3 (f(i) chiama InternalLog lo prendo a 1 e quella al 2)
@@ -457,7 +457,7 @@ namespace PlainLogger {
             // frame 3 that overload's caller. Calling this from any other depth reports the wrong
             // method or throws when the stack is too shallow.
             MethodBase methodBase = st.GetFrames()[frameIDX].GetMethod();
-            string method2Log = methodBase.Module.Name;
+            string moduleName = methodBase.Module.Name;
             string methodName = string.Format("{0}.{1}", methodBase.ReflectedType.FullName, methodBase.Name); 
             string parametersList = "";
             System.Reflection.ParameterInfo[] parameters = methodBase.GetParameters();
@@ -493,7 +493,7 @@ namespace PlainLogger {
                         lvlForLog = "X";
                         break;
                 }
-                newMsg += string.Format("[{0}][{1}:{2}{3}] - {4}", lvlForLog, method2Log, methodName, parametersList, msg);
+                newMsg += string.Format("[{0}][{1}:{2}{3}] - {4}", lvlForLog, moduleName, methodName, parametersList, msg);
             
             return newMsg;
         }

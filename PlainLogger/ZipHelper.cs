@@ -39,7 +39,7 @@ namespace PlainLogger {
             if (String.IsNullOrEmpty(sourceFilePath))
                 throw new ArgumentNullException("sourceFilePath");
             if (String.IsNullOrEmpty(outFolderPath))
-                throw new ArgumentNullException("drainFolderPath");
+                throw new ArgumentNullException("outFolderPath");
 
             using (Stream fileStreamIn = File.OpenRead(sourceFilePath)) {
                 //Decomprimo
@@ -231,7 +231,7 @@ namespace PlainLogger {
             if (String.IsNullOrEmpty(sourceFilePath))
                 throw new ArgumentNullException("sourceFilePath");
             if (String.IsNullOrEmpty(outFilePath))
-                throw new ArgumentNullException("drainFilePath");
+                throw new ArgumentNullException("outFilePath");
 
             // Create truncates an existing file, so no old bytes remain after the new archive.
             using (Stream fsIn = File.Create(outFilePath)) {
