@@ -42,11 +42,11 @@ Public Class TabQB
            Dim bCaricato As Boolean
 		Try
                Dim cSql As String = ""
-			Dim cFileMdb As String = ""
-			'crea il nome dell'mdb
-               cFileMdb = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "Controlli\XML\QuadroB.xml")
+			Dim cFileXml As String = ""
+			'crea il nome del file xml
+               cFileXml = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "Controlli\XML\QuadroB.xml")
                DS_QB = New DataSet()
-               DS_QB.ReadXml(cFileMdb, XmlReadMode.ReadSchema)
+               DS_QB.ReadXml(cFileXml, XmlReadMode.ReadSchema)
 
                ' A table is kept only if it has rows. A missing table raises an exception, which
                ' is swallowed and leaves this field and every later one Nothing.
@@ -424,7 +424,7 @@ Public Class TabQB
            Dim cFiltro As String = ""
            Dim Tipo As String = ""
            Dim lTempoMax, lTempoMin As Integer
-           Dim dv4C As DataView
+           Dim dvGGMaxUn As DataView
            Dim nIndice As Integer
            Dim bTrovato As Boolean = False
            Dim Pos, UltimaPos As Integer
@@ -432,22 +432,22 @@ Public Class TabQB
                If Tab_GGMAXUN.Rows.Count > 0 Then
                    cFiltro = "Dal <= '" & mese & "'"
                    cFiltro = cFiltro & " and Al >= '" & mese & "'"
-                   dv4C = New DataView(Tab_GGMAXUN)
-                   dv4C.RowFilter = cFiltro
-                   If dv4C.Count > 0 Then
-                       For nIndice = 0 To dv4C.Count - 1
+                   dvGGMaxUn = New DataView(Tab_GGMAXUN)
+                   dvGGMaxUn.RowFilter = cFiltro
+                   If dvGGMaxUn.Count > 0 Then
+                       For nIndice = 0 To dvGGMaxUn.Count - 1
                            ' Codes containing "*" are compared literally. Other codes are used as
                            ' Like patterns, where "?", "#" and "[...]" are wildcards.
-                           If InStr(CStr(dv4C(nIndice).Item(FLD_TABDMQB_Codice)), "*") > 0 Then
-                               If coduff.Codice = CStr(dv4C(nIndice).Item(FLD_TABDMQB_Codice)) Then
-                                   Pos = ValoreUguaglianza(coduff.Codice, CStr(dv4C(nIndice).Item(FLD_TABDMQB_Codice)))
+                           If InStr(CStr(dvGGMaxUn(nIndice).Item(FLD_TABDMQB_Codice)), "*") > 0 Then
+                               If coduff.Codice = CStr(dvGGMaxUn(nIndice).Item(FLD_TABDMQB_Codice)) Then
+                                   Pos = ValoreUguaglianza(coduff.Codice, CStr(dvGGMaxUn(nIndice).Item(FLD_TABDMQB_Codice)))
                                    ' UltimaPos starts at 0, so a row is only taken when at least
                                    ' one of its four positions matches.
                                    If Pos > UltimaPos Then
                                        UltimaPos = Pos
-                                       lTempoMax = CInt(dv4C(nIndice).Item(FLD_TABDMQB_ValUnMax))
-                                       lTempoMin = CInt(dv4C(nIndice).Item(FLD_TABDMQB_ValUnMin))
-                                       Tipo = CStr(dv4C(nIndice).Item(FLD_TABDMQB_Tipo))
+                                       lTempoMax = CInt(dvGGMaxUn(nIndice).Item(FLD_TABDMQB_ValUnMax))
+                                       lTempoMin = CInt(dvGGMaxUn(nIndice).Item(FLD_TABDMQB_ValUnMin))
+                                       Tipo = CStr(dvGGMaxUn(nIndice).Item(FLD_TABDMQB_Tipo))
                                        bTrovato = True
                                        ' Both branches stop at the first matching row, so row
                                        ' order in GGMAXUN decides which row wins.
@@ -455,13 +455,13 @@ Public Class TabQB
                                    End If
                                End If
                            Else
-                               If coduff.Codice Like CStr(dv4C(nIndice).Item(FLD_TABDMQB_Codice)) Then
-                                   Pos = ValoreUguaglianza(coduff.Codice, CStr(dv4C(nIndice).Item(FLD_TABDMQB_Codice)))
+                               If coduff.Codice Like CStr(dvGGMaxUn(nIndice).Item(FLD_TABDMQB_Codice)) Then
+                                   Pos = ValoreUguaglianza(coduff.Codice, CStr(dvGGMaxUn(nIndice).Item(FLD_TABDMQB_Codice)))
                                    If Pos > UltimaPos Then
                                        UltimaPos = Pos
-                                       lTempoMax = CInt(dv4C(nIndice).Item(FLD_TABDMQB_ValUnMax))
-                                       lTempoMin = CInt(dv4C(nIndice).Item(FLD_TABDMQB_ValUnMin))
-                                       Tipo = CStr(dv4C(nIndice).Item(FLD_TABDMQB_Tipo))
+                                       lTempoMax = CInt(dvGGMaxUn(nIndice).Item(FLD_TABDMQB_ValUnMax))
+                                       lTempoMin = CInt(dvGGMaxUn(nIndice).Item(FLD_TABDMQB_ValUnMin))
+                                       Tipo = CStr(dvGGMaxUn(nIndice).Item(FLD_TABDMQB_Tipo))
                                    End If
                                    bTrovato = True
                                    Exit For
@@ -483,8 +483,8 @@ Public Class TabQB
                End If
            Catch ex As Exception
            Finally
-               If Not dv4C Is Nothing Then
-                   dv4C.Dispose()
+               If Not dvGGMaxUn Is Nothing Then
+                   dvGGMaxUn.Dispose()
                End If
            End Try
        End Sub

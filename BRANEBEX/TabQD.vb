@@ -31,11 +31,11 @@ Public Class TabQD
     Private Function CaricaDataset() As Boolean
         Try
             Dim cSql As String = ""
-            Dim cFileMdb As String = ""
-            'crea il nome dell'mdb
-            cFileMdb = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "Controlli\XML\QuadroD.xml")
+            Dim cFileXml As String = ""
+            'crea il nome del file xml
+            cFileXml = System.IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "Controlli\XML\QuadroD.xml")
             DS_QD = New DataSet()
-            DS_QD.ReadXml(cFileMdb, XmlReadMode.ReadSchema)
+            DS_QD.ReadXml(cFileXml, XmlReadMode.ReadSchema)
 
             If DS_QD.Tables("QD").Rows.Count > 0 Then
                 Tab_QD = DS_QD.Tables("QD")
