@@ -19,8 +19,8 @@ Public Class TabCACSC
     ''' must cover the whole requested range.
     ''' </summary>
     Public Function EsisteCA(ByVal sCA As String, _
-        Optional ByVal dDal As Date = CDate(#12/31/1899#), _
-        Optional ByVal dAl As Date = CDate(#12/31/9999#)) As Boolean
+        Optional ByVal dDal As Date = #12/31/1899#, _
+        Optional ByVal dAl As Date = #12/31/9999#) As Boolean
         Dim bb_ris As Boolean = False, sFiltro As String
         Dim DV_appo As DataView
         Try
@@ -104,8 +104,8 @@ Public Class TabCACSC
     ''' Callers put this value into progrCA filters.
     ''' </summary>
     Private Function ProgressivoCA(ByVal sCA As String, _
-        Optional ByVal dDal As Date = CDate(#12/31/1899#), _
-        Optional ByVal dAl As Date = CDate(#12/31/9999#) _
+        Optional ByVal dDal As Date = #12/31/1899#, _
+        Optional ByVal dAl As Date = #12/31/9999# _
         ) As Integer
 
         Dim DV_appo As DataView
@@ -150,8 +150,8 @@ Public Class TabCACSC
     ''' that is 70401, 704XX, 7XXXX, XXXXX. Matching ignores case.
     ''' </summary>
     Public Function CompatibilitaCACSC(ByVal sCA As String, ByVal sCSC As String, _
-        Optional ByVal dDal As Date = CDate(#12/31/1899#), _
-        Optional ByVal dAl As Date = CDate(#12/31/9999#) _
+        Optional ByVal dDal As Date = #12/31/1899#, _
+        Optional ByVal dAl As Date = #12/31/9999# _
         ) As Boolean
         Try
             Dim DV_appo As DataView
@@ -277,8 +277,8 @@ Public Class TabCACSC
     ''' consulted.
     ''' </summary>
     Public Function CompatibilitaCACA(ByVal sCA As String, ByVal sCa1 As String, _
-        Optional ByVal dDal As Date = CDate(#12/31/1899#), _
-        Optional ByVal dAl As Date = CDate(#12/31/9999#) _
+        Optional ByVal dDal As Date = #12/31/1899#, _
+        Optional ByVal dAl As Date = #12/31/9999# _
         ) As Boolean
         Dim CACAINCOMP As Boolean = False
         Dim CACACOMP As Boolean = False

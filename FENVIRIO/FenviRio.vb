@@ -263,7 +263,7 @@ Public Class FenviRio
                         Try
                             ' StringaCA is optional. A missing element throws inside this Try and
                             ' gives an empty list.
-                            ListaSTR = .SelectSingleNode("StringaCA").InnerText.Trim + ""
+                            ListaSTR = .SelectSingleNode("StringaCA").InnerText.Trim
                         Catch
                             ListaSTR = ""
                         End Try
@@ -509,7 +509,7 @@ Public Class FenviRio
                             ' StringaCA is required here. A missing element throws and the whole
                             ' call fails, whereas the other builders treat a missing StringaCA as
                             ' an empty list.
-                            l = .SelectSingleNode("StringaCA").InnerText + ""
+                            l = .SelectSingleNode("StringaCA").InnerText
 
 
                             If l <> "" Then
@@ -639,7 +639,7 @@ Public Class FenviRio
                         ContentNodo = ContentNodo & "<PRE>S</PRE>"
                         ContentNodo = ContentNodo & "<CSC>" & .SelectSingleNode("CSC").InnerText & "</CSC>"
                         Try
-                            ListaSTR = .SelectSingleNode("StringaCA").InnerText.Trim + ""
+                            ListaSTR = .SelectSingleNode("StringaCA").InnerText.Trim
                         Catch
                             ListaSTR = ""
                         End Try
@@ -656,7 +656,7 @@ Public Class FenviRio
                         Try
                             ' RaccUL is optional, like StringaCA. SedeCompetente and
                             ' CodiceFiscaleAzienda are required, and a missing one fails the call.
-                            sBackUpListaSTR = .SelectSingleNode("RaccUL").InnerText.Trim + ""
+                            sBackUpListaSTR = .SelectSingleNode("RaccUL").InnerText.Trim
                         Catch
                             sBackUpListaSTR = ""
                         End Try
@@ -1015,8 +1015,8 @@ Public Class FenviRio
         ' with the current culture, so it is the first of the month only where the day comes
         ' first.
         If AnnoMese <> "" Then
-            anno = CInt(AnnoDenuncia(AnnoMese))
-            mese = CInt(MeseDenuncia(AnnoMese))
+            anno = AnnoDenuncia(AnnoMese)
+            mese = MeseDenuncia(AnnoMese)
             'prendo il primo giorno di sistema del mese in input
             d = "01" & "/" & mese & "/" & anno
         Else
@@ -1046,8 +1046,8 @@ Public Class FenviRio
         Dim Stringa As String = ""
 
         If AnnoMese <> "" Then
-            anno = CInt(AnnoDenuncia(AnnoMese))
-            mese = CInt(MeseDenuncia(AnnoMese))
+            anno = AnnoDenuncia(AnnoMese)
+            mese = MeseDenuncia(AnnoMese)
             'prendo il primo giorno di sistema del mese in input
             d = CDate("01" & "/" & CStr(mese) & "/" & CStr(anno))
         Else
@@ -1078,8 +1078,8 @@ Public Class FenviRio
         Dim mese As Integer
 
         If AnnoMese <> "" Then
-            anno = CInt(AnnoDenuncia(AnnoMese))
-            mese = CInt(MeseDenuncia(AnnoMese))
+            anno = AnnoDenuncia(AnnoMese)
+            mese = MeseDenuncia(AnnoMese)
             'prendo il primo giorno di sistema del mese in input
             d = "01" & "/" & mese & "/" & anno
         Else
@@ -1108,8 +1108,8 @@ Public Class FenviRio
         Dim Stringa As String = ""
 
         If AnnoMese <> "" Then
-            anno = CInt(AnnoDenuncia(AnnoMese))
-            mese = CInt(MeseDenuncia(AnnoMese))
+            anno = AnnoDenuncia(AnnoMese)
+            mese = MeseDenuncia(AnnoMese)
             'prendo il primo giorno di sistema del mese in input
             d = CDate("01" & "/" & CStr(mese) & "/" & CStr(anno))
         Else
@@ -1159,8 +1159,8 @@ Public Class FenviRio
         Dim mese As Integer
 
         If AnnoMese <> "" Then
-            anno = CInt(AnnoDenuncia(AnnoMese))
-            mese = CInt(MeseDenuncia(AnnoMese))
+            anno = AnnoDenuncia(AnnoMese)
+            mese = MeseDenuncia(AnnoMese)
             'prendo il primo giorno di sistema del mese in input
             d = "01" & "/" & mese & "/" & anno
         Else
@@ -1190,8 +1190,8 @@ Public Class FenviRio
         Dim mese As Integer
 
         If AnnoMese <> "" Then
-            anno = CInt(AnnoDenuncia(AnnoMese))
-            mese = CInt(MeseDenuncia(AnnoMese))
+            anno = AnnoDenuncia(AnnoMese)
+            mese = MeseDenuncia(AnnoMese)
             'prendo il primo giorno di sistema del mese in input
             d = "01" & "/" & mese & "/" & anno
         Else
@@ -1222,8 +1222,8 @@ Public Class FenviRio
         Dim mese As Integer
 
         If annomese <> "" Then
-            anno = CInt(AnnoDenuncia(annomese))
-            mese = CInt(MeseDenuncia(annomese))
+            anno = AnnoDenuncia(annomese)
+            mese = MeseDenuncia(annomese)
             'prendo il primo giorno di sistema del mese in input
             d = "01" & "/" & mese & "/" & anno
         Else
@@ -1345,7 +1345,7 @@ Public Class FenviRio
                             ContentNodo = ""
                             ContentNodo = ContentNodo & "<CSC>" & .SelectSingleNode("CSC").InnerText & "</CSC>"
                             Try
-                                ListaSTR = .SelectSingleNode("StringaCA").InnerText.Trim + ""
+                                ListaSTR = .SelectSingleNode("StringaCA").InnerText.Trim
                             Catch
                                 ListaSTR = ""
                             End Try

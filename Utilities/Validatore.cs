@@ -140,9 +140,9 @@ namespace Utilities
             // any trailing part is dropped. With neither marker, ind_punto becomes Length - 1 and
             // the whole message is kept. An empty message gives -1 and Substring(0, 0), so nothing
             // is written.
-            int ind_punto = str.Substring(0, str.Length).IndexOf(". Error");
+            int ind_punto = str.IndexOf(". Error");
             if (ind_punto == -1)
-                ind_punto = str.Substring(0, str.Length).IndexOf(".  Error");
+                ind_punto = str.IndexOf(".  Error");
             if (ind_punto == -1)
                 ind_punto = str.Length - 1;
 

@@ -138,9 +138,9 @@ Public Class Validatore
 
         ' The message is cut after the period that comes before ". Error", and that period is
         ' kept. If neither pattern is found, the whole message is kept.
-        pos = Message.Substring(0, Message.Length).IndexOf(". Error")
+        pos = Message.IndexOf(". Error")
         If pos = -1 Then
-            pos = Message.Substring(0, Message.Length).IndexOf(".  Error")
+            pos = Message.IndexOf(".  Error")
         End If
         If pos = -1 Then
             pos = Message.Length - 1

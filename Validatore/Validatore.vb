@@ -86,9 +86,9 @@ Public Class Validatore
                 numRiga = .LineNumber
                 numpos = .LinePosition
             End With
-            posis = msgerr.Substring(0, msgerr.Length).IndexOf(". Error")
+            posis = msgerr.IndexOf(". Error")
             If posis = -1 Then
-                posis = msgerr.Substring(0, msgerr.Length).IndexOf(".  Error")
+                posis = msgerr.IndexOf(".  Error")
             End If
             If posis = -1 Then
                 posis = msgerr.Length - 1

@@ -32,10 +32,10 @@ Public Class Transform
 
 		xslArgs.AddExtensionObject("urn:INPSExtObjects", oExtensionObject)
 		Try
-			xslt.Load(xslFileName, settings, CType(myRes, XmlResolver))
+			xslt.Load(xslFileName, settings, myRes)
 
 			Using xmlReader As XmlReader = System.Xml.XmlReader.Create(xmlFileName)
-				xslt.Transform(xmlReader, xslArgs, writer, CType(myRes, XmlResolver))
+				xslt.Transform(xmlReader, xslArgs, writer, myRes)
 			End Using
 			writer.Flush()
 			m_success = True
@@ -84,10 +84,10 @@ Public Class Transform
 			End If
 
 			Dim myRes As New System.Xml.XmlUrlResolver()
-			xslt.Load(xslFileName, settings, CType(myRes, XmlResolver))
+			xslt.Load(xslFileName, settings, myRes)
 
 			Dim xmlReader As XmlReader = System.Xml.XmlReader.Create(xmlFileName)
-			xslt.Transform(xmlReader, xslArgs, writer, CType(myRes, XmlResolver))
+			xslt.Transform(xmlReader, xslArgs, writer, myRes)
 
 			writer.Flush()
 			m_success = True
