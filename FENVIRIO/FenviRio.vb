@@ -1264,7 +1264,6 @@ Public Class FenviRio
 
     End Function
 
-    'Bug 12685
     Public Function ValiditaCodice2(ByVal tipoCodice As String, ByVal codice As String, Optional attributo As String = "") As Integer
 
         'tipoCodice = "ESCLUSIONEEVENTO" o ...
