@@ -11,7 +11,7 @@ Imports UniEMensIndiv.WS_CC
 ''' Matricola and period), Dati\EntiPubblici.xml (public employers by codice fiscale and period),
 ''' Dati\SportSpett.xml (sport/entertainment groups), Dati\DMAG.xml (farms by CIDA) and
 ''' Collezioni\&lt;name&gt;\ (control-file collections). A key it does not hold gets the error
-''' outcome of its operation; the operations no job uses answer with a fault.
+''' outcome of its operation; the operations the program does not call answer with a fault.
 ''' </summary>
 <ServiceBehavior(InstanceContextMode:=InstanceContextMode.PerCall, IncludeExceptionDetailInFaults:=True)>
 Public Class ServizioCaratteristicheContributive

@@ -1,7 +1,7 @@
 Imports Xunit
 Imports BRANEBEX
 
-' Job 16: the BRANEBEX classes FenviRio rests on (CodiceFiscale, Matricola).
+' The BRANEBEX classes FenviRio rests on (CodiceFiscale, Matricola).
 Public Class BraneBexTests
 
     <Fact>

@@ -1,6 +1,6 @@
 Imports Xunit
 
-' Job 16: FENVIRIO.FenviRio's code and date/week functions, as the stylesheets call them.
+' FENVIRIO.FenviRio's code and date/week functions, as the stylesheets call them.
 Public Class FenviRioTests
     Private ReadOnly F As New FENVIRIO.FenviRio
 

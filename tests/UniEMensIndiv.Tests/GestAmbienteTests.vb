@@ -5,7 +5,7 @@ Imports System.Xml.Linq
 Imports Xunit
 Imports UniEMensIndiv
 
-' Job 2: GestAmbiente fetches the control-file collections from the service stand-in (in this process, on a free
+' GestAmbiente fetches the control-file collections from the service stand-in (in this process, on a free
 ' port); with the service unreachable GestConn is shown and the environment stays uninitialised.
 <Collection("Programma")>
 Public Class GestAmbienteTests

@@ -3,7 +3,7 @@ Imports Xunit
 Imports PlainLogger
 Imports LOG_LEVEL = PlainLogger.PlainLogger.LOG_LEVEL
 
-' Job 14: PlainLogger, ZipHelper and StreamFile.
+' PlainLogger, ZipHelper and StreamFile.
 Public Class PlainLoggerTests
 
     <Fact>

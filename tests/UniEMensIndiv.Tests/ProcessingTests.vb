@@ -4,7 +4,7 @@ Imports Xunit
 Imports UniEMensIndiv
 Imports WinForms = System.Windows.Forms
 
-' Jobs 3, 5 and 8: "Prova di validazione" behind the gate, phases 0-4 in the program's window, with the Esito screens
+' "Prova di validazione" behind the gate, phases 0-4 in the program's window, with the Esito screens
 ' (Log, LogGravita, GestGravita) clicked as a user clicks them.
 <Collection("Programma")>
 Public Class ProcessingTests
@@ -88,7 +88,7 @@ Public Class ProcessingTests
     End Function
 
     <Fact>
-    Public Sub Job3_ProvaRunsPhases0To4AndMakesNoFile()
+    Public Sub ProvaRunsPhases0To4AndMakesNoFile()
         Dim r = Runs(Ok("Esempio_Valido.xml"))(0)
         Assert.Equal("True", r("init"))
         Assert.Equal({"PROVA DI VALIDAZIONE FLUSSO UNIEMENS", " completata con successo.", " esito positivo ", " non previste."},
@@ -98,7 +98,7 @@ Public Class ProcessingTests
     End Sub
 
     <Fact>
-    Public Sub Job8_EMensFileGoesThroughThePhasesWithItsOwnCollection()
+    Public Sub EMensFileGoesThroughThePhasesWithItsOwnCollection()
         Dim r = Runs(Ok("Esempio_EMens.xml"))(0)
         Assert.Equal({"PROVA DI VALIDAZIONE FLUSSO EMENS", "True"}, {r("lblProva"), r("emens")})
         ' Phase 2 asked the service for the position (CarContrEMens2) and merged it; phase 3 ran EMens.xslt.
@@ -107,7 +107,7 @@ Public Class ProcessingTests
     End Sub
 
     <Fact>
-    Public Sub Job5_Gravity2_LogGravitaThenGestGravitaForcesWritesForzAndGoesOn()
+    Public Sub Gravity2_LogGravitaThenGestGravitaForcesWritesForzAndGoesOn()
         Dim r = Runs(Ok("Esempio_Gravita2.xml", "btn_ctrl1", "btn_Gest1"))(0)
         Assert.Equal("LogGravita;GestGravita;", r("dialogs"))
         Assert.Contains("E204", r("LogGravita"))

@@ -4,8 +4,8 @@ Imports Xunit
 Imports UniEMensIndiv
 Imports WinForms = System.Windows.Forms
 
-' Job 6: the phase-2 error screens (AzSenzaCC, ErroriListaPosPA, ErroriEnpals) shown by the window's Esito button, with
-' "Continua l'elaborazione" going on to phase 3 and "Termina" stopping. Job 7: "Mostra dati aziendali", the viewers and
+' The phase-2 error screens (AzSenzaCC, ErroriListaPosPA, ErroriEnpals) shown by the window's Esito button, with
+' "Continua l'elaborazione" going on to phase 3 and "Termina" stopping. "Mostra dati aziendali", the viewers and
 ' their CSV export, and CCViewerEnforcerer before saving. Everything is clicked in the program's own windows.
 <Collection("Programma")>
 Public Class ScreensTests
@@ -105,7 +105,7 @@ Public Class ScreensTests
     Private Shared ReadOnly PosizioneIgnota As String() = {"<ListaPosPA>", "<PosContributiva><Matricola>5509999990</Matricola></PosContributiva><ListaPosPA>"}
 
     <Fact>
-    Public Sub Job6_AzSenzaCCListsTheUnknownPositionAndContinuaGoesOnToPhase3()
+    Public Sub AzSenzaCCListsTheUnknownPositionAndContinuaGoesOnToPhase3()
         Dim r = Run(Denuncia("ScreensAzSenzaCC", PosizioneIgnota), False, {"btn_CC"}, "AzSenzaCC=btnContinua")
 
         Assert.Equal("AzSenzaCC;", r("seen"))
@@ -132,7 +132,7 @@ Public Class ScreensTests
     End Sub
 
     <Fact>
-    Public Sub Job7_MostraDatiAziendaliShowsEachSectionAndExportsItsCSV()
+    Public Sub MostraDatiAziendaliShowsEachSectionAndExportsItsCSV()
         Dim r = Run(Denuncia("ScreensDati", {}), False, {"btnMostraCC"}, "CCViewerSelector=btnPosDMAG,btnTorna", "CCViewer=btnEsporta,btnTorna")
 
         Assert.Equal("True True True True", r("CCViewerSelector"))

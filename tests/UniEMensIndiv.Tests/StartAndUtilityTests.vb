@@ -5,7 +5,7 @@ Imports ICSharpCode.SharpZipLib.Zip
 Imports Xunit
 Imports UniEMensIndiv
 
-' Jobs 1, 9, 11 and 13 through the program's own windows: Index, and Utility with its GestConn, message boxes and
+' The start and the utilities through the program's own windows: Index, and Utility with its GestConn, message boxes and
 ' file dialog, driven as a user would by a timer while each window is modal.
 <Collection("Programma")>
 Public Class StartAndUtilityTests

@@ -5,8 +5,8 @@ Imports Xunit
 Imports UniEMensIndiv
 Imports WinForms = System.Windows.Forms
 
-' Jobs 4 and 10: phase 4 in "Valida File e genera Flusso" mode makes the .UniEM (behind the gate), and Utility's
-' distinta verifies, decrypts and decodes it; an altered file is refused. Job 12: restart.dat is replayed. Job 13: Ritorno warns while the file is unsaved.
+' Phase 4 in "Valida File e genera Flusso" mode makes the .UniEM (behind the gate), and Utility's
+' distinta verifies, decrypts and decodes it; an altered file is refused. restart.dat is replayed. Ritorno warns while the file is unsaved.
 <Collection("Programma")>
 Public Class TransmissionTests
 
@@ -52,7 +52,7 @@ Public Class TransmissionTests
         End Function
 
         ''' <summary>
-        ''' Job 13: after phase 4 in Validazione mode, without "Salva file...", Ritorno asks first. Answers "No" (the
+        ''' After phase 4 in Validazione mode, without "Salva file...", Ritorno asks first. Answers "No" (the
         ''' window stays), then Ritorno again and "Yes" (the window goes back). Returns the questions asked and whether
         ''' the window was still open after "No".
         ''' </summary>

@@ -5,7 +5,7 @@ Imports System.Xml.Xsl
 Imports Xunit
 Imports Utilities
 
-' Job 14 (CryptoHelper) and the Utilities helpers the program calls: SignHelper, SerializationHelper, XsltHelper.
+' CryptoHelper and the Utilities helpers the program calls: SignHelper, SerializationHelper, XsltHelper.
 Public Class UtilitiesTests
 
     Private Shared ReadOnly Plain As Byte() = Text.Encoding.UTF8.GetBytes("<UniemensEnvelope><UniemensBody>ricevuta</UniemensBody></UniemensEnvelope>")

@@ -3,7 +3,7 @@ Imports System.Xml
 Imports System.Xml.Xsl
 Imports Xunit
 
-' Job 15: the validators New2005.Validatore and Utilities.Validatore and
+' The validators New2005.Validatore and Utilities.Validatore and
 ' the two XSLT transforms, on a small schema made here.
 Public Class ValidatoreTests
     Implements IDisposable
