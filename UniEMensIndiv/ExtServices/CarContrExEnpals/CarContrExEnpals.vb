@@ -346,8 +346,8 @@ Namespace ExtServices.CarContrExEnpals
 
         ''' <summary>
         ''' Returns True both after a merge that leaves no PosSportSpet without Denominazione and when
-        ''' there is nothing to request; in the
-        ''' second case nomefileCC is set to the input file. A service error is thrown out of here.
+        ''' there is nothing to request; in the second case nomefileCC is set to the input file. A
+        ''' service error is thrown out of here.
         ''' </summary>
         Public Overrides Function EnpalsServiceOK(inputFilePath As String, ByRef nomefileCC As String, nomefileXSLTCC_Local As String) As Boolean
 
