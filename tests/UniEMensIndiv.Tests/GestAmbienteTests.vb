@@ -57,6 +57,11 @@ Public Class GestAmbienteTests
     ''' phase 3) puts its own configuration system in place, which in a non-default AppDomain no longer reads the
     ''' domain's configuration file: it is started here and the domain's own system put back.
     ''' </summary>
+    ''' <summary>A sample declaration of the service stand-in (stubs/ServiceStandIn/Esempi).</summary>
+    Friend Shared Function Esempio(ByVal name As String, <Runtime.CompilerServices.CallerFilePath> Optional src As String = "") As String
+        Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(src), "..", "..", "stubs", "ServiceStandIn", "Esempi", name))
+    End Function
+
     Public MustInherit Class ProgramRunner
         Inherits MarshalByRefObject
         Protected Sub New()
@@ -66,6 +71,10 @@ Public Class GestAmbienteTests
             If own IsNot Nothing Then field.SetValue(Nothing, own)
             PlainLogger.PlainLogger.Enabled = True
         End Sub
+
+        Protected Shared Function Find(ByVal f As System.Windows.Forms.Control, ByVal name As String) As System.Windows.Forms.Control
+            Return f.Controls.Find(name, True)(0)
+        End Function
     End Class
 
     Public Class AmbienteRunner

@@ -12,10 +12,6 @@ Public Class ProcessingTests
     Public Class ProcessingRunner
         Inherits GestAmbienteTests.ProgramRunner
 
-        Private Shared Function Find(ByVal f As WinForms.Control, ByVal name As String) As WinForms.Control
-            Return f.Controls.Find(name, True)(0)
-        End Function
-
         ''' <summary>
         ''' Fetches the collections, opens the window on the file in Prova mode and clicks the given buttons of
         ''' the main window in turn. A dialog that opens is noted with the report it shows and left with the button
@@ -74,13 +70,9 @@ Public Class ProcessingTests
         End Function
     End Class
 
-    Private Shared Function Esempio(ByVal name As String, <Runtime.CompilerServices.CallerFilePath> Optional src As String = "") As String
-        Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(src), "..", "..", "stubs", "ServiceStandIn", "Esempi", name))
-    End Function
-
     ''' <summary>Runs each file in one program domain against the stand-in on a free port.</summary>
     Private Shared Function Runs(ParamArray files As Tuple(Of String, String(), String())()) As List(Of Dictionary(Of String, String))
-        Return GestAmbienteTests.WithProgram(Function(runner As ProcessingRunner) files.Select(Function(t) runner.Run(Esempio(t.Item1), t.Item2, t.Item3)).ToList())
+        Return GestAmbienteTests.WithProgram(Function(runner As ProcessingRunner) files.Select(Function(t) runner.Run(GestAmbienteTests.Esempio(t.Item1), t.Item2, t.Item3)).ToList())
     End Function
 
     Private Shared Function Ok(ByVal file As String, ParamArray buttons As String()) As Tuple(Of String, String(), String())

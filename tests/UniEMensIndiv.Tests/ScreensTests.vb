@@ -13,10 +13,6 @@ Public Class ScreensTests
     Public Class ScreensRunner
         Inherits GestAmbienteTests.ProgramRunner
 
-        Private Shared Function Find(ByVal f As WinForms.Control, ByVal name As String) As WinForms.Control
-            Return f.Controls.Find(name, True)(0)
-        End Function
-
         Private Shared Sub Click(ByVal f As WinForms.Control, ByVal name As String)
             CType(Find(f, name), WinForms.Button).PerformClick()
         End Sub
@@ -87,8 +83,8 @@ Public Class ScreensTests
     End Class
 
     ''' <summary>The sample that calls all four services, with the given text replaced, in a file of its own.</summary>
-    Private Shared Function Denuncia(ByVal name As String, ByVal sostituzioni As String(), <Runtime.CompilerServices.CallerFilePath> Optional src As String = "") As String
-        Dim testo = File.ReadAllText(Path.Combine(Path.GetDirectoryName(src), "..", "..", "stubs", "ServiceStandIn", "Esempi", "Esempio_Valido.xml"))
+    Private Shared Function Denuncia(ByVal name As String, ByVal sostituzioni As String()) As String
+        Dim testo = File.ReadAllText(GestAmbienteTests.Esempio("Esempio_Valido.xml"))
         For i As Integer = 0 To sostituzioni.Length - 1 Step 2
             testo = testo.Replace(sostituzioni(i), sostituzioni(i + 1))
         Next

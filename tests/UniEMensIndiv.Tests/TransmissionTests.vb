@@ -141,7 +141,7 @@ Public Class TransmissionTests
 
     <Fact>
     Public Sub RitornoWarnsWhileTheUniEMIsUnsaved_NoStays_YesGoesBack()
-        Dim r = GestAmbienteTests.WithProgram(Function(runner As TransmissionRunner) runner.RitornoSenzaSalvare(Esempio("Esempio_Valido.xml")))
+        Dim r = GestAmbienteTests.WithProgram(Function(runner As TransmissionRunner) runner.RitornoSenzaSalvare(GestAmbienteTests.Esempio("Esempio_Valido.xml")))
         Assert.Contains("non è stato ancora salvato", r(0))
         Assert.Equal(2, r(0).Split("|"c).Length)
         Assert.Equal({"True", "False"}, {r(1), r(2)})
@@ -150,7 +150,7 @@ Public Class TransmissionTests
     <Fact>
     Public Sub RestartDatIsTakenUpWithItsFileAndModeAndDeleted()
         Dim input = Path.Combine(Path.GetTempPath(), "Riavvio" & Guid.NewGuid().ToString("N").Substring(0, 6) & ".xml")
-        File.Copy(Esempio("Esempio_Valido.xml"), input)
+        File.Copy(GestAmbienteTests.Esempio("Esempio_Valido.xml"), input)
         Try
             Dim r = GestAmbienteTests.WithProgram(Function(runner As TransmissionRunner) runner.Restart(input, 0))
             Assert.Equal({"False", input, "False"}, r.Take(3).ToArray())
@@ -161,16 +161,12 @@ Public Class TransmissionTests
         End Try
     End Sub
 
-    Private Shared Function Esempio(ByVal name As String, <Runtime.CompilerServices.CallerFilePath> Optional src As String = "") As String
-        Return Path.Combine(Path.GetDirectoryName(src), "..", "..", "stubs", "ServiceStandIn", "Esempi", name)
-    End Function
-
     <Fact>
     Public Sub ValidaMakesTheUniEMThatTheDistintaVerifiesAndDecodes()
         GestAmbienteTests.WithProgram(
             Function(r As TransmissionRunner)
                 Dim input = Path.Combine(Path.GetTempPath(), "Denuncia" & Guid.NewGuid().ToString("N").Substring(0, 6) & ".xml")
-                File.Copy(Esempio("Esempio_Valido.xml"), input)
+                File.Copy(GestAmbienteTests.Esempio("Esempio_Valido.xml"), input)
                 Dim made = r.Valida(input)
                 Dim uniem = made.Single(Function(f) f.Contains("output") AndAlso f.Contains("_Ricevuta_OK_"))
                 Assert.Contains(made, Function(f) f.Contains("backup") AndAlso Path.GetFileName(f) = Path.GetFileName(uniem))
