@@ -11,24 +11,8 @@ Namespace WS_CC
         Inherits System.ServiceModel.ClientBase(Of WS_CC.ICaratteristicheContributive)
         Implements WS_CC.ICaratteristicheContributive
         
-        Public Sub New()
-            MyBase.New
-        End Sub
-        
         Public Sub New(ByVal endpointConfigurationName As String)
             MyBase.New(endpointConfigurationName)
-        End Sub
-        
-        Public Sub New(ByVal endpointConfigurationName As String, ByVal remoteAddress As String)
-            MyBase.New(endpointConfigurationName, remoteAddress)
-        End Sub
-        
-        Public Sub New(ByVal endpointConfigurationName As String, ByVal remoteAddress As System.ServiceModel.EndpointAddress)
-            MyBase.New(endpointConfigurationName, remoteAddress)
-        End Sub
-        
-        Public Sub New(ByVal binding As System.ServiceModel.Channels.Binding, ByVal remoteAddress As System.ServiceModel.EndpointAddress)
-            MyBase.New(binding, remoteAddress)
         End Sub
         
         Public Function GetCaratteristicheContributivePosPA(ByVal input As CCPubblicoRequest) As CCPubblicoResponse Implements WS_CC.ICaratteristicheContributive.GetCaratteristicheContributivePosPA
