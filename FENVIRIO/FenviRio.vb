@@ -865,9 +865,9 @@ Public Class FenviRio
         m = dateTime.Minute
         s = dateTime.Second
 
-        ' The parts are not zero-padded: 7 March 2005 at 09:05:03 gives "2005-3-7T9:5:3". This is
-        ' local time with no offset, and such strings do not sort correctly as text.
-        result = String.Concat(anno.ToString(), "-", mese.ToString(), "-", g.ToString(), "T", h.ToString(), ":", m.ToString(), ":", s.ToString())
+        ' The parts are zero-padded: 7 March 2005 at 09:05:03 gives "2005-03-07T09:05:03". This is
+        ' local time with no offset.
+        result = String.Concat(anno.ToString("0000"), "-", mese.ToString("00"), "-", g.ToString("00"), "T", h.ToString("00"), ":", m.ToString("00"), ":", s.ToString("00"))
 
         Return result
     End Function
