@@ -432,7 +432,13 @@ Public Class GestoreControlli
             Dim Ignora As Integer = 0
         End Try
 
-        ultimoLS.MoveNext()
+        If ultimoLS IsNot Nothing Then
+            If ultimoLS.MoveNext() Then
+                strCC = ultimoLS.Current.Value
+            Else
+                strCC = ""
+            End If
+        End If
 
         strXMLfilePath = Me.ResolveFileUrl("TabCompTipoLav", "Controlli\XML\CompTipoLav.xml")
         Dim bDalOk As Boolean
@@ -544,7 +550,7 @@ Public Class GestoreControlli
                     ' in another document must import it first.
                     NodoRC = DocXMLRC.CreateNode(Xml.XmlNodeType.Element, "NodoCodUffQB", "")
                     strInnerXML = "<Codice>" & .Codice & "</Codice>"
-                    strInnerXML = strInnerXML & "<Descrizione>" & .Descrizione & "</Descrizione>"
+                    strInnerXML = strInnerXML & "<Descrizione>" & System.Security.SecurityElement.Escape(.Descrizione) & "</Descrizione>"
                     strInnerXML = strInnerXML & "<NumDipendenti>" & .NumDipendenti & "</NumDipendenti>"
                     strInnerXML = strInnerXML & "<NumGiornate>" & .NumGiornate & "</NumGiornate>"
                     strInnerXML = strInnerXML & "<SommaADebito>" & .SommaADebito & "</SommaADebito>"
