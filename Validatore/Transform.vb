@@ -95,6 +95,7 @@ Public Class Transform
                 xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
                 Argomento.Name = "pin"
                 Argomento.Value = Pin
+                xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
                 Argomento.Name = "classeut"
                 Argomento.Value = classeUt
                 xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
@@ -118,7 +119,7 @@ Public Class Transform
             DtInzio = DateTime.Now
             ' Reached only after a successful transformation, so this event always reports no
             ' errors. A failure jumps to Catch and no end event fires.
-            RaiseEvent TerminataTrasformazione(xslFileName.ToString, DtInzio, Not (result))
+            RaiseEvent TerminataTrasformazione(xmlFileName.ToString, DtInzio, Not (result))
 
         Catch
             ' The error is raised again with its number, source, description and help data, so
@@ -126,6 +127,8 @@ Public Class Transform
             Dim e As ErrObject
             e = Err()
             e.Raise(e.Number, e.Source, e.Description, e.HelpFile, e.HelpContext)
+        Finally
+            componentitrasf.Dispose()
         End Try
         Return result
     End Function
@@ -168,6 +171,7 @@ Public Class Transform
                 xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
                 Argomento.Name = "pin"
                 Argomento.Value = Pin
+                xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
                 Argomento.Name = "classeut"
                 Argomento.Value = classeUt
                 xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
@@ -183,12 +187,14 @@ Public Class Transform
             writer.Flush()
             result = True
             DtInzio = DateTime.Now
-            RaiseEvent TerminataTrasformazione(xslFileName.ToString, DtInzio, Not (result))
+            RaiseEvent TerminataTrasformazione(xmlFileName.ToString, DtInzio, Not (result))
 
         Catch
             Dim e As ErrObject
             e = Err()
             e.Raise(e.Number, e.Source, e.Description, e.HelpFile, e.HelpContext)
+        Finally
+            componentitrasf.Dispose()
         End Try
         Return result
     End Function
@@ -231,6 +237,7 @@ Public Class Transform
                 xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
                 Argomento.Name = "pin"
                 Argomento.Value = Pin
+                xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
                 Argomento.Name = "classeut"
                 Argomento.Value = classeUt
                 xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
@@ -248,15 +255,17 @@ Public Class Transform
             Call xslTran.Transform(xsltdoc, xsltArg, writer, resolver)
             writer.Flush()
             result = True
+            DtInzio = DateTime.Now
             RaiseEvent TerminataTrasformazione("", DtInzio, Not (result))
         Catch
             Dim e As ErrObject
             e = Err()
             e.Raise(e.Number, e.Source, e.Description, e.HelpFile, e.HelpContext)
+        Finally
+            ' Disposed only after Transform has returned, because the stylesheet calls into this
+            ' object while the transformation runs.
+            componentitrasf.Dispose()
         End Try
-        ' Disposed only after Transform has returned, because the stylesheet calls into this
-        ' object while the transformation runs.
-        componentitrasf.Dispose()
         Return result
     End Function
     ''' <summary>
@@ -296,6 +305,7 @@ Public Class Transform
                 xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
                 Argomento.Name = "pin"
                 Argomento.Value = Pin
+                xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
                 Argomento.Name = "classeut"
                 Argomento.Value = classeUt
                 xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
@@ -311,14 +321,15 @@ Public Class Transform
             writer.Flush()
             result = True
             DtInzio = DateTime.Now
-            RaiseEvent TerminataTrasformazione(xslFileName.ToString, DtInzio, Not (result))
+            RaiseEvent TerminataTrasformazione(xmlFileName.ToString, DtInzio, Not (result))
 
         Catch
             Dim e As ErrObject
             e = Err()
             e.Raise(e.Number, e.Source, e.Description, e.HelpFile, e.HelpContext)
+        Finally
+            componentitrasf.Dispose()
         End Try
-        componentitrasf.Dispose()
         Return result
     End Function
     ''' <summary>
@@ -359,6 +370,7 @@ Public Class Transform
                 xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
                 Argomento.Name = "pin"
                 Argomento.Value = Pin
+                xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
                 Argomento.Name = "classeut"
                 Argomento.Value = classeUt
                 xsltArg.AddParam(Argomento.Name, "", Argomento.Value)
@@ -373,6 +385,7 @@ Public Class Transform
             Call xslTran.Transform(xsltdoc, xsltArg, writer, resolver)
             writer.Flush()
             result = True
+            DtInzio = DateTime.Now
             RaiseEvent TerminataTrasformazione("", DtInzio, Not (result))
 
 
@@ -380,8 +393,9 @@ Public Class Transform
             Dim e As ErrObject
             e = Err()
             e.Raise(e.Number, e.Source, e.Description, e.HelpFile, e.HelpContext)
+        Finally
+            componentitrasf.Dispose()
         End Try
-        componentitrasf.Dispose()
         Return result
     End Function
     ''' <summary>
