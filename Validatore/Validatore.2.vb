@@ -77,6 +77,7 @@ Public Class Validatore
 
         Try
             txtwriter = writer
+            m_Nomefile = ""
 
 
             ' The stream is rewound, so it must be seekable and can already have been read.
@@ -84,7 +85,7 @@ Public Class Validatore
             txtreader = New XmlTextReader(streamfile)
 
             Dim ris As Boolean = Validazione()
-            txtwriter.Flush()
+            If Not IsNothing(txtwriter) Then txtwriter.Flush()
             Return ris
         Catch e As Exception
 
@@ -123,7 +124,11 @@ Public Class Validatore
         index = Message.LastIndexOf("(")
         lastpos = Message.LastIndexOf(")")
 
-        value = Message.Substring(index + 1, lastpos - index - 1).Split(","c)
+        If index >= 0 AndAlso lastpos > index Then
+            value = Message.Substring(index + 1, lastpos - index - 1).Split(","c)
+        Else
+            value = New String() {}
+        End If
         Try
             CurrentPosition = value(0)
         Catch
@@ -190,7 +195,7 @@ Public Class Validatore
             reader.ValidationType = ValidationType.Schema
 
             Dim now As Date = Date.Now
-            RaiseEvent IniziataValidazione("", now)
+            RaiseEvent IniziataValidazione(m_Nomefile, now)
             If Not IsNothing(txtwriter) Then
                 With txtwriter
                     .WriteStartDocument()
@@ -244,15 +249,15 @@ Public Class Validatore
                         Case "Collaboratore" 'modifica del 20-02-2008
                             CFCollaboratore = ""
                         Case "CFAzienda"
-                            swCFAzienda = Not swCFAzienda
+                            If Not .IsEmptyElement Then swCFAzienda = Not swCFAzienda
                         Case "AnnoMeseDenuncia"
-                            swAnnoMese = Not swAnnoMese
+                            If Not .IsEmptyElement Then swAnnoMese = Not swAnnoMese
                         Case "Matricola"
-                            swMatricola = Not swMatricola
+                            If Not .IsEmptyElement Then swMatricola = Not swMatricola
                         Case "CFLavoratore"
-                            swCFLavoratore = Not swCFLavoratore
+                            If Not .IsEmptyElement Then swCFLavoratore = Not swCFLavoratore
                         Case "CFCollaboratore"
-                            swCFCollaboratore = Not swCFCollaboratore
+                            If Not .IsEmptyElement Then swCFCollaboratore = Not swCFCollaboratore
                         Case ""
 
                             Dim flag As Boolean = True
@@ -278,7 +283,7 @@ Public Class Validatore
             End With
 
             now = Date.Now
-            RaiseEvent TerminataValidazione("", now, Not m_success)
+            RaiseEvent TerminataValidazione(m_Nomefile, now, Not m_success)
 
             If Not IsNothing(txtwriter) Then
                 With txtwriter
