@@ -51,7 +51,11 @@ Public Class Validatore
         txtwriter = writer
         txtreader = New StreamReader(filename)
         m_Nomefile = filename
-        Return Validazione()
+        Try
+            Return Validazione()
+        Finally
+            txtreader.Close()
+        End Try
     End Function
     Public Function Validate(ByVal streamfile As Stream, ByRef writer As XmlTextWriter) As Boolean
 
@@ -59,8 +63,11 @@ Public Class Validatore
             txtwriter = writer
             streamfile.Seek(0, SeekOrigin.Begin)
             txtreader = New IO.StreamReader(streamfile)
+            m_Nomefile = ""
             Validate = Validazione()
-            txtwriter.Flush()
+            If txtwriter IsNot Nothing Then
+                txtwriter.Flush()
+            End If
         Catch ex As Exception
             Err.Raise(Err.Number, "Validate-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         Finally
@@ -149,7 +156,7 @@ Public Class Validatore
             vreader = XmlReader.Create(txtreader, m_Settings)
             'Start Validating
             BuildDate = DateTime.Now()
-            RaiseEvent IniziataValidazione("", BuildDate)
+            RaiseEvent IniziataValidazione(m_Nomefile, BuildDate)
             If Not IsNothing(Me.txtwriter) Then
                 With txtwriter
                     .WriteStartDocument()
@@ -202,16 +209,16 @@ Public Class Validatore
                             CFCollaboratore = ""
 
                         Case "CFAzienda"
-                            swCFAzienda = Not swCFAzienda
+                            If Not .IsEmptyElement Then swCFAzienda = Not swCFAzienda
                         Case "AnnoMeseDenuncia"
-                            swAnnoMese = Not swAnnoMese
+                            If Not .IsEmptyElement Then swAnnoMese = Not swAnnoMese
 
                         Case "Matricola"
-                            swMatricola = Not swMatricola
+                            If Not .IsEmptyElement Then swMatricola = Not swMatricola
                         Case "CFLavoratore"
-                            swCFLavoratore = Not swCFLavoratore
+                            If Not .IsEmptyElement Then swCFLavoratore = Not swCFLavoratore
                         Case "CFCollaboratore"
-                            swCFCollaboratore = Not swCFCollaboratore
+                            If Not .IsEmptyElement Then swCFCollaboratore = Not swCFCollaboratore
 
 
                         Case ""
@@ -233,7 +240,7 @@ Public Class Validatore
             End With
             'Stop Validating:
             BuildDate = DateTime.Now()
-            RaiseEvent TerminataValidazione("", BuildDate, Not m_success)
+            RaiseEvent TerminataValidazione(m_Nomefile, BuildDate, Not m_success)
             If Not IsNothing(Me.txtwriter) Then
                 With txtwriter
                     If Not m_success Then
