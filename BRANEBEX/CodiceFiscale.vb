@@ -64,9 +64,10 @@ Public Class CodiceFiscale
 
                                     m_bOmocodice = True
                                     m_sAppoCodFisc = TrasformaOmocodice(m_sCodFisc)
-                                    ' A reconstructed code whose date comes out as CDateZero is
+                                    ' A reconstructed code whose day or month is impossible is
                                     ' rejected even though its check letter matched.
-                                    If DeterminaData() = CDateZero Then
+                                    Dim dRicostruita As Date = DeterminaData()
+                                    If dRicostruita.Day <> CInt(Giorno()) Or dRicostruita.Month <> CInt(Mese()) Then
                                         m_bOmocodice = False
                                         'in alcuni casi difficilmente ricostruibili, pur
                                         'soddisfacendo tutti i criteri risultava esatto,
@@ -181,11 +182,11 @@ Public Class CodiceFiscale
         ANNORIFER = CInt(Mid(m_sAppoCodFisc, 7, 2))
         ANNOFONDNOW = CInt(Right(Format(ANNOATTUALE, "0000"), 2))
 
-        ' The two-digit year goes in the current century only if that year plus one is not later
-        ' than now; otherwise it goes back a century. With the current year ending in 24, a code
-        ' year of 23 stays in this century and 24 falls in the previous one.
+        ' The two-digit year goes in the current century only if that year is not later than
+        ' now; otherwise it goes back a century. With the current year ending in 24, a code
+        ' year of 24 stays in this century and 25 falls in the previous one.
         VALORE = CInt(Left(Format(ANNOATTUALE, "0000"), 2))
-        If ((VALORE * 100 + ANNORIFER + 1) <= ANNOATTUALE) Then
+        If ((VALORE * 100 + ANNORIFER) <= ANNOATTUALE) Then
             Anno_Finale = Format(VALORE, "00")
         Else
             Anno_Finale = Format(VALORE - 1, "00")
@@ -420,7 +421,7 @@ Public Class CodiceFiscale
         Appo2 = 0
         For Ctr = 1 To Lun
             Appo2 = Appo2 + 1
-            car = Mid(Nome, Ctr, 1)
+            car = Mid(Trim(Nome), Ctr, 1)
 
             Select Case car
                 Case "à"
@@ -638,6 +639,8 @@ Public Class CodiceFiscale
 
     Private Sub Inizializza()
         m_bPersonaFisica = True
+        m_bPersonaGiuridica = False
+        m_bVaticano = False
         m_bEsatto = False
         m_bInaccettabile = False
         m_bOmocodice = False
