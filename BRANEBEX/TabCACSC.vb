@@ -26,7 +26,7 @@ Public Class TabCACSC
         Try
 
             ' Resetto eventuali modifiche
-            Tab_CA.RejectChanges()
+            If Not Tab_CA Is Nothing Then Tab_CA.RejectChanges()
 
             If dDal = #12/31/1899# Then
                 dDal = Date.Now.Date
@@ -36,7 +36,7 @@ Public Class TabCACSC
             End If
 
             ' ciclo dapprima sulla tab CA
-            If Tab_CA.Rows.Count > 0 Then
+            If Not Tab_CA Is Nothing AndAlso Tab_CA.Rows.Count > 0 Then
                 ' Verifico che esista il CA
                 sFiltro = "codice = '" & sCA & "'"
                 sFiltro = sFiltro & " and dAl <= '" & dDal & "'"
@@ -74,10 +74,10 @@ Public Class TabCACSC
             Dim sAttivita As String = Right(sCSC, 2)
 
             ' Resetto eventuali modifiche
-            Tab_CSC.RejectChanges()
+            If Not Tab_CSC Is Nothing Then Tab_CSC.RejectChanges()
 
             ' ciclo sulla tab CSC
-            If Tab_CSC.Rows.Count > 0 Then
+            If Not Tab_CSC Is Nothing AndAlso Tab_CSC.Rows.Count > 0 Then
                 ' Verifico che la CSC passata sia presente nella tabella tab_CSC
                 Dim sFiltro As String = "ramo = '" & sRamo & "'"
                 sFiltro = sFiltro & " and classe = '" & sClasse & "'"
@@ -121,10 +121,10 @@ Public Class TabCACSC
             End If
 
             ' Resetto eventuali modifiche
-            Tab_CA.RejectChanges()
+            If Not Tab_CA Is Nothing Then Tab_CA.RejectChanges()
 
             ' ciclo dapprima sulla tab CA
-            If Tab_CA.Rows.Count > 0 Then
+            If Not Tab_CA Is Nothing AndAlso Tab_CA.Rows.Count > 0 Then
                 ' Verifico che esista il CA
                 sFiltro = "Codice = '" & sCA & "'"
                 sFiltro = sFiltro & " and dAl <= '" & dDal & "'"
@@ -161,7 +161,7 @@ Public Class TabCACSC
             Dim EsisteCategoria As Boolean
 
             ' Resetto eventuali modifiche
-            Tab_CACSC.RejectChanges()
+            If Not Tab_CACSC Is Nothing Then Tab_CACSC.RejectChanges()
 
             If dDal = #12/31/1899# Then
                 dDal = Date.Now.Date
@@ -184,7 +184,7 @@ Public Class TabCACSC
             sCACSC_Categoria = "XXXXX"
 
             ' Cerco la CSC della matricola nella CA selezionata sulla Tab_CACSC
-            If Tab_CACSC.Rows.Count > 0 Then
+            If Not Tab_CACSC Is Nothing AndAlso Tab_CACSC.Rows.Count > 0 Then
                 ' Verifico che la CSC sia della CA passata
                 sFiltro = "CA = '" & sCA & "'"
                 ' Ties the rows to the CA version valid for the same range, as numbered by
@@ -204,7 +204,7 @@ Public Class TabCACSC
 
             iRis = 0
 
-            If DV_appo.Count > 0 Then
+            If Not DV_appo Is Nothing AndAlso DV_appo.Count > 0 Then
                 ' Esiste la CA per la CSC data
                 ' Cerco prima CSC esatta, poi la genLinea, poi la genSublinea e, infine, la genCategoria
 
@@ -289,8 +289,8 @@ Public Class TabCACSC
             Dim k, j As Integer
 
             ' Resetto eventuali modifiche
-            Tab_CACAINCOMP.RejectChanges()
-            Tab_CACACOMP.RejectChanges()
+            If Not Tab_CACAINCOMP Is Nothing Then Tab_CACAINCOMP.RejectChanges()
+            If Not Tab_CACACOMP Is Nothing Then Tab_CACACOMP.RejectChanges()
 
             If dDal = #12/31/1899# Then
                 dDal = Date.Now.Date
@@ -306,7 +306,7 @@ Public Class TabCACSC
             CompatibilitaCACA = False
 
             ' Esamino prima le CA incompatibili
-            If Tab_CACAINCOMP.Rows.Count > 0 Then
+            If Not Tab_CACAINCOMP Is Nothing AndAlso Tab_CACAINCOMP.Rows.Count > 0 Then
                 ' Verifico che esista il CA
                 sFiltro = "CA = '" & sCA & "'"
                 sFiltro = sFiltro & " and CAINCOMP = '" & sCa1 & "'"
@@ -321,7 +321,10 @@ Public Class TabCACSC
                     CACAINCOMP = True
                 End If
             End If
-            If Not CACAINCOMP Then
+            If Not CACAINCOMP AndAlso Tab_CACACOMP Is Nothing Then
+                ' Nessuna riga di compatibilita: sono compatibili
+                CompatibilitaCACA = True
+            ElseIf Not CACAINCOMP Then
                 sFiltro = "CA = '" & sCA & "'"
                 sFiltro = sFiltro & " and progrCA = '" & iProgrCA.ToString & "'"
                 sFiltro = sFiltro & " and dAl <= '" & dDal & "'"
