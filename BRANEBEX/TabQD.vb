@@ -85,9 +85,9 @@ Public Class TabQD
                     ' Only the first matching row is used, even if several rows fall within
                     ' the dates.
                     Dim row As DataRowView = dvQD(0)
-                    sCodice = CStr(row.Item(FLD_TABDMQD_Codice)) & ""
-                    sDescr = CStr(row.Item(FLD_TABDMQD_Descr)) & ""
-                    sAltraInfo = CStr(row.Item(FLD_TABDMQD_Aiuto)) & ""
+                    sCodice = row.Item(FLD_TABDMQD_Codice).ToString()
+                    sDescr = row.Item(FLD_TABDMQD_Descr).ToString()
+                    sAltraInfo = row.Item(FLD_TABDMQD_Aiuto).ToString()
                     dDalQD = CDate(row.Item(FLD_TABDMQD_Dal))
                     dAlQD = CDate(row.Item(FLD_TABDMQD_Al))
                     row = Nothing
