@@ -28,7 +28,13 @@ Public Class CryptClass
 
     Public Function ExecuteCrypt(ByVal NameFileSrc As String, ByVal NameFileDest As String) As Boolean
         Dim strmInput As Stream = File.OpenRead(NameFileSrc)
-        Dim strmOutput As Stream = File.Create(NameFileDest)
+        Dim strmOutput As Stream = Nothing
+        Try
+            strmOutput = File.Create(NameFileDest)
+        Catch
+            strmInput.Close()
+            Throw
+        End Try
 
         Try
             ExecuteCrypt = ExecuteCrypt(strmInput, strmOutput)
@@ -79,7 +85,13 @@ Public Class CryptClass
     Public Function ExecuteDecrypt(ByVal NameFileSrc As String, ByVal NameFileDest As String) As Boolean
 
         Dim strmInput As Stream = File.OpenRead(NameFileSrc)
-        Dim strmOutput As Stream = File.Create(NameFileDest)
+        Dim strmOutput As Stream = Nothing
+        Try
+            strmOutput = File.Create(NameFileDest)
+        Catch
+            strmInput.Close()
+            Throw
+        End Try
 
         Try
             ExecuteDecrypt = ExecuteDecrypt(strmInput, strmOutput)
@@ -182,9 +194,14 @@ Public Class CryptClass
         Dim cs1 As New CryptoStream(encStream, decryptor, CryptoStreamMode.Read)
 
         Dim buff(StringToBytes(text).Length) As Byte
+        Dim total As Integer = 0
+        Dim n As Integer
         Try
             ' Read the decrypted information from the stream.
-            cs1.Read(buff, 0, buff.Length)
+            Do
+                n = cs1.Read(buff, total, buff.Length - total)
+                total += n
+            Loop While n > 0 AndAlso total < buff.Length
 
         Catch ex As Exception
             Err.Raise(Err.Number, Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
@@ -195,7 +212,7 @@ Public Class CryptClass
         End Try
 
         ' Return the decrypted value.
-        Return Encoding.Unicode.GetString(buff)
+        Return Encoding.Unicode.GetString(buff, 0, total)
     End Function
 
     Private Function StringToBytes(ByVal s As String) As Byte()
@@ -275,9 +292,14 @@ Public Class CryptClass
         encStream = New MemoryStream(buff2)
         Dim cs2 As New CryptoStream(encStream, decryptor, CryptoStreamMode.Read)
         Dim buff(CInt(InputStream.Length - 1)) As Byte
+        Dim total As Integer = 0
+        Dim n As Integer
         Try
             ' Read the decrypted data out of the crypto stream and write it to the memory stream.
-            cs2.Read(buff, 0, buff.Length)
+            Do
+                n = cs2.Read(buff, total, buff.Length - total)
+                total += n
+            Loop While n > 0 AndAlso total < buff.Length
 
         Catch ex As Exception
             Err.Raise(Err.Number, Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
@@ -287,7 +309,7 @@ Public Class CryptClass
         End Try
 
         Dim ms As New MemoryStream
-        ms.Write(buff, 0, buff.Length)
+        ms.Write(buff, 0, total)
         ms.Flush()
         Return ms
     End Function

@@ -5,7 +5,7 @@ Imports System.Xml.Xsl
 Imports Xunit
 Imports Utilities
 
-' CryptoHelper and the Utilities helpers the program calls: SignHelper, SerializationHelper, XsltHelper.
+' CryptoHelper and the Utilities helpers the program calls: SignHelper, SerializationHelper, XsltHelper; the program's older CryptClass.
 Public Class UtilitiesTests
 
     Private Shared ReadOnly Plain As Byte() = Text.Encoding.UTF8.GetBytes("<UniemensEnvelope><UniemensBody>ricevuta</UniemensBody></UniemensEnvelope>")
@@ -20,6 +20,15 @@ Public Class UtilitiesTests
             Assert.Equal(Plain, back)
             Assert.Equal(Plain, CType(s, MemoryStream).ToArray())
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub CryptClassDecryptsBackToTheSameBytes()
+        Dim cipher As Stream = New MemoryStream(), back As Stream = New MemoryStream()
+        Dim c As New UniEMensIndiv.CryptClass()
+        Assert.True(c.ExecuteCrypt(New MemoryStream(Plain), cipher))
+        Assert.True(c.ExecuteDecrypt(cipher, back))
+        Assert.Equal(Plain, CType(back, MemoryStream).ToArray())
     End Sub
 
     <Fact>
