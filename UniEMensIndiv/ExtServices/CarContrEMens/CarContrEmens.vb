@@ -64,7 +64,7 @@ Namespace ExtServices.CarContrEMens
         ''' throws.
         ''' </summary>
         Protected Overrides Function InserisciCarContr_Uni(ByVal nomefileCC As String, ByVal nomefileXSLTCC As String, ByVal fileValidato As String) As Boolean
-            Dim outC As XmlWriter
+            Dim outC As XmlWriter = Nothing
             Dim Settings As XmlWriterSettings
             Dim blnRes As Boolean
             Dim Transformer As Validatore.New2005.Transform = Nothing
@@ -96,6 +96,9 @@ Namespace ExtServices.CarContrEMens
                 bEsito = False
                 ErrorHandler.Handler.Raise(True, Err.Number, "InserisciCarContr_Uni-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
             Finally
+                If outC IsNot Nothing Then
+                    outC.Close()
+                End If
                 If Transformer IsNot Nothing Then
                     Transformer.Dispose()
                 End If
@@ -810,10 +813,8 @@ Namespace ExtServices.CarContrEMens
                                     PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, "Chiamata a GetCaratteristicheContributiveList effettuata")
                                     If Not response Is Nothing Or (response Is Nothing And bindError = MAXTRIES) Then bInvBindWS = False
                                 Finally
-                                    If bindError = MAXTRIES Then
-                                        PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, "Ripristino proxy precedente")
-                                        System.Net.WebRequest.DefaultWebProxy = OldProxyWS
-                                    End If
+                                    PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, "Ripristino proxy precedente")
+                                    System.Net.WebRequest.DefaultWebProxy = OldProxyWS
                                 End Try
                             End Using
                             If bInvBindWS And bindError < MAXTRIES Then
