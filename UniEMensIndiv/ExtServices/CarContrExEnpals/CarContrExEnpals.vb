@@ -446,7 +446,7 @@ Namespace ExtServices.CarContrExEnpals
 
             'Inserimento Car. Contr.
             Dim objXMLTransform As Validatore.New2005.Transform = Nothing
-            Dim xwXMLwriterSerpFile As Xml.XmlWriter
+            Dim xwXMLwriterSerpFile As Xml.XmlWriter = Nothing
 
             Dim bEsito As Boolean
             Try
@@ -484,6 +484,9 @@ Namespace ExtServices.CarContrExEnpals
                 ' Disposed in Finally so it is released on both success and error.
                 If objXMLTransform IsNot Nothing Then
                     objXMLTransform.Dispose()
+                End If
+                If xwXMLwriterSerpFile IsNot Nothing Then
+                    xwXMLwriterSerpFile.Close()
                 End If
             End Try
 
