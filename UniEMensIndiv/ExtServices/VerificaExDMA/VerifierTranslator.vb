@@ -374,10 +374,12 @@ Namespace ExtServices.VerificaExDMA
                                                 keepTryingWEBPROXREM = False
                                             End If
 
+                                        Catch ex1 As Exception
+                                            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERR, ex1)
                                         Finally
-                                            If retryWEBPROXREMCount = retryMaxCount Then
-                                                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.COMMON, "Ripristino proxy precedente")
-                                                Net.WebRequest.DefaultWebProxy = originalProxy
+                                            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.COMMON, "Ripristino proxy precedente")
+                                            Net.WebRequest.DefaultWebProxy = originalProxy
+                                            If retryWEBPROXREMCount = retryMaxCount AndAlso responseVERDMA Is Nothing Then
                                                 _ccErrMsg.Add(Date.Now.ToString("yyyyMMdd-HHmmss.fff") & "/" & New StackFrame().GetMethod().Name & " -- " & ex.Message)
                                             End If
                                         End Try
@@ -643,10 +645,12 @@ Namespace ExtServices.VerificaExDMA
                                                 keepTryingWEBPROXREM = False
                                             End If
 
+                                        Catch ex1 As Exception
+                                            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERR, ex1)
                                         Finally
-                                            If retryWEBPROXREMCount = retryMaxCount Then
-                                                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.COMMON, "Ripristino proxy precedente")
-                                                Net.WebRequest.DefaultWebProxy = originalProxy
+                                            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.COMMON, "Ripristino proxy precedente")
+                                            Net.WebRequest.DefaultWebProxy = originalProxy
+                                            If retryWEBPROXREMCount = retryMaxCount AndAlso responseVERDMA Is Nothing Then
                                                 _ccErrMsg.Add(Date.Now.ToString("yyyyMMdd-HHmmss.fff") & "/" & New StackFrame().GetMethod().Name & " -- " & ex.Message)
                                             End If
                                         End Try
