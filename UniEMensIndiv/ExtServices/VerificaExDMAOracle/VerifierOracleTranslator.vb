@@ -373,10 +373,12 @@ Namespace ExtServices.VerificaExDMAOracle
                                                 retry1 = False
                                             End If
 
+                                        Catch ex1 As Exception
+                                            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERROR, ex1)
                                         Finally
-                                            If methodTriesCount = 5 Then
-                                                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.INFO, "Ripristino proxy precedente")
-                                                WebRequest.DefaultWebProxy = currentDefaultProxy
+                                            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.INFO, "Ripristino proxy precedente")
+                                            WebRequest.DefaultWebProxy = currentDefaultProxy
+                                            If methodTriesCount = 5 AndAlso CC_Response Is Nothing Then
                                                 _ccErrMsg.Add(DateTime.Now.ToString("yyyyMMdd-HHmmss.fff") & "/" & New StackFrame().GetMethod().Name & " -- " & ex.Message)
                                             End If
                                         End Try
@@ -409,7 +411,7 @@ Namespace ExtServices.VerificaExDMAOracle
                     PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERROR, String.Format("WS_CC.GetCaratteristicheContributivePosPA ha tornato dati nulli dopo {0} tentativi", certTriesCount))
                     _ccErrMsg.Add(DateTime.Now.ToString("yyyyMMdd-HHmmss.fff") & "/" & New StackFrame().GetMethod().Name & " -- " & String.Format("La chiamata al metodo WS_CC.GetCaratteristicheContributivePosPA ha tornato dati nulli dopo {0} tentativi.", certTriesCount))
 
-                ElseIf CC_Response.Errori.Length > 0 Then
+                ElseIf CC_Response.Errori IsNot Nothing AndAlso CC_Response.Errori.Length > 0 Then
 
                 End If
 
@@ -426,20 +428,20 @@ Namespace ExtServices.VerificaExDMAOracle
                 End If
 
                 'Il file  Car_Cont.xml viene salvato solo se il servizio AZ165_CC.GetCaratteristiche...
-                If Not CC_Response Is Nothing And (CC_Response.Esito = "0" Or CC_Response.Esito = "2") Then
+                If Not CC_Response Is Nothing AndAlso (CC_Response.Esito = "0" Or CC_Response.Esito = "2") Then
                     serviceResponsePath = FilesManager.File_DMAResponsePath
                     BuildDataContentXML(CC_Response, FilesManager.File_CarContrPosPAPath)
                     InserisciCarContr_PosPA(serviceResponsePath, XSLTUniemensCCPosPAPath, inputFilePath)
                 End If
                 ' Error rows take precedence: even after a "0"/"2" answer, a non-empty Errori
                 ' switches serviceResponsePath to the error file and rewrites it with the rows.
-                If CC_Response.Errori.Length > 0 Then
+                If CC_Response IsNot Nothing AndAlso CC_Response.Errori IsNot Nothing AndAlso CC_Response.Errori.Length > 0 Then
                     serviceResponsePath = FilesManager.File_DMAErrorResponsePath
                     BuildErrorContentXML(CC_Response, serviceResponsePath)
                 End If
 
                 If CC_Response IsNot Nothing Then
-                    PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.INFO, String.Format("Esito Verifica Anagrafica: {0} (OK=0)", CC_Response.Errori.Length <= 0))
+                    PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.INFO, String.Format("Esito Verifica Anagrafica: {0} (OK=0)", CC_Response.Errori Is Nothing OrElse CC_Response.Errori.Length <= 0))
                     ' Only Esito "0" returns True. Esito "2" still produces the data files above
                     ' but returns False.
                     retValue = (CC_Response.Esito = "0")
@@ -464,10 +466,11 @@ Namespace ExtServices.VerificaExDMAOracle
             End Try
 
             ' Any entry in _ccErrMsg ends the method with an exception instead of a return value.
-            ' Entries come from a Nothing response after all attempts, from reaching the fifth
-            ' fallback attempt, and from the outer Catch. So a plain False return means the
-            ' service answered, but with a non-zero Esito. The log file is written before the
-            ' throw; if writing it fails, that is only logged and the exception is still thrown.
+            ' Entries come from a Nothing response after all attempts, from a fifth fallback
+            ' attempt that also gave Nothing, and from the outer Catch. So a plain False return
+            ' means the service answered, but with a non-zero Esito. The log file is written
+            ' before the throw; if writing it fails, that is only logged and the exception is
+            ' still thrown.
             If _ccErrMsg.Count > 0 Then
                 Dim newEx As String = "Si è verificato un problema nel recupero delle Caratteristiche Contributive. L'elaborazione non può continuare. Si prega di ripetere l'operazione."
                 Try
@@ -656,10 +659,12 @@ Namespace ExtServices.VerificaExDMAOracle
                                                 retry1 = False
                                             End If
 
+                                        Catch ex1 As Exception
+                                            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERROR, ex1)
                                         Finally
-                                            If methodTriesCount = 5 Then
-                                                PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.INFO, "Ripristino proxy precedente")
-                                                WebRequest.DefaultWebProxy = currentDefaultProxy
+                                            PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.INFO, "Ripristino proxy precedente")
+                                            WebRequest.DefaultWebProxy = currentDefaultProxy
+                                            If methodTriesCount = 5 AndAlso VA_Response Is Nothing Then
                                                 _ccErrMsg.Add(DateTime.Now.ToString("yyyyMMdd-HHmmss.fff") & "/" & New StackFrame().GetMethod().Name & " -- " & ex.Message)
                                             End If
                                         End Try
@@ -815,10 +820,9 @@ Namespace ExtServices.VerificaExDMAOracle
                 If Not response Is Nothing And Not response.Errori Is Nothing And response.Errori.Length > 0 Then
                     parent.Add(New XAttribute("Esito", response.Esito))
 
-                    ' Error rows are written only when DataList is also set. Without DataList the
-                    ' file gets one empty RigaErrore even though Errori has rows. DataInizio and
+                    ' Every error row is written. DataInizio and
                     ' DataFine are never written by this method.
-                    If response.DataList IsNot Nothing Then
+                    If response.Errori IsNot Nothing Then
                         For Each riga As WS_CC.CCRigaErrore In response.Errori
                             Dim child As XElement = New XElement("RigaErrore")
                             child.Add(New XElement("IdRiga", riga.IdRiga))
@@ -881,7 +885,7 @@ Namespace ExtServices.VerificaExDMAOracle
                 parent.Add(New XAttribute(XNamespace.Xmlns + "xsd", xsd))
 
 
-                If Not response Is Nothing And Not response.DataList Is Nothing And response.DataList.Length > 0 Then
+                If Not response Is Nothing AndAlso Not response.DataList Is Nothing AndAlso response.DataList.Length > 0 Then
                     Dim childAziende As XElement
 
                     Dim childCodiceEnte As XElement
@@ -1082,7 +1086,7 @@ Namespace ExtServices.VerificaExDMAOracle
 
             Dim esito As Boolean
             Dim xslt As Validatore.New2005.Transform = Nothing
-            Dim sw As System.Xml.XmlWriter 'E' il TextWriter del file di OutPut
+            Dim sw As System.Xml.XmlWriter = Nothing 'E' il TextWriter del file di OutPut
 
             PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.INFO, String.Format("Inizio metodo (nomefileCC={0}, nomefileXSLTCC={1}, fileValidato={2})", nomefileCC, nomefileXSLTCC, fileValidato))
 
@@ -1124,6 +1128,9 @@ Namespace ExtServices.VerificaExDMAOracle
                 ' The Transform object is disposed whether the transform succeeded or threw.
                 If Not xslt Is Nothing Then
                     xslt.Dispose()
+                End If
+                If Not sw Is Nothing Then
+                    sw.Close()
                 End If
 
             End Try
