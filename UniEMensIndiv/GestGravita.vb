@@ -251,15 +251,22 @@ Public Class GestGravita
             ' must exist, or the writer throws and the catch reports it.
             xslWriter = New XmlTextWriter(NomeFileLogErrori, System.Text.Encoding.UTF8)
 
-            Dim t As New Validatore.New2005.Transform(NomeFileXSLTLogErrori)
-            If Not IsNothing(t) Then
-                ' The same error file is the input for every key. Only the parameters change
-                ' between calls.
-                If t.TransformXML(m_nomeFileErr, xslWriter, m) Then
+            Try
+                Dim t As New Validatore.New2005.Transform(NomeFileXSLTLogErrori)
+                If Not IsNothing(t) Then
+                    ' The same error file is the input for every key. Only the parameters change
+                    ' between calls.
+                    If t.TransformXML(m_nomeFileErr, xslWriter, m) Then
+                        xslWriter.Close()
+                        xslWriter = Nothing
+                    End If
+                End If
+            Finally
+                If xslWriter IsNot Nothing Then
                     xslWriter.Close()
                     xslWriter = Nothing
                 End If
-            End If
+            End Try
 
             wbLog.Navigate(NomeFileLogErrori)
 
@@ -1162,9 +1169,10 @@ Public Class GestGravita
         If m_IdFile = m_ArrayList.Count - 1 Then
 
             ' On success this disposes the form, which closes the dialog.
-            SalvaForzato()
-            wbLog.Dispose()
-            m_Continua = 1
+            If SalvaForzato() Then
+                wbLog.Dispose()
+                m_Continua = 1
+            End If
 
         Else
 
