@@ -22,7 +22,7 @@ Partial Public Class GestUniEMensIndiv
     Private Function ImpostaTCTL() As Boolean
         PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, String.Format("Inizio metodo: IN={0} TRANS={1} OUT={2}", FilesManager.File_UNIEMENSInputFilePath, FilesManager.File_XSLTTCTLPath, FilesManager.File_TCTLPath))
 
-        Dim TW As XmlWriter
+        Dim TW As XmlWriter = Nothing
         Dim TXS As XmlWriterSettings = New XmlWriterSettings
         TXS.Indent = True
         TXS.IndentChars = vbTab
@@ -54,6 +54,9 @@ Partial Public Class GestUniEMensIndiv
             ImpostaTCTL = False
 
         Finally
+            If TW IsNot Nothing Then
+                TW.Close()
+            End If
             If m_TR IsNot Nothing Then
                 m_TR.Dispose()
             End If
@@ -232,9 +235,8 @@ Partial Public Class GestUniEMensIndiv
     End Function
 
     ''' <summary>
-    ''' Returns 0 to 3 from PresentiErrori, or 4 when the checks throw. It also returns 0 when the
-    ''' integrity check fails or the transform reports failure, because esito is never set on those
-    ''' paths.
+    ''' Returns 0 to 3 from PresentiErrori, or 4 when the checks throw or the transform reports
+    ''' failure. A failed integrity check ends the program through DCBL.CriticalExit.
     ''' </summary>
     Private Function ControlliOK() As Integer
         PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.DEBUG, "Inizio metodo")
@@ -278,6 +280,7 @@ Partial Public Class GestUniEMensIndiv
 
             GestoreControlliNew.Init()
 
+            Dim lWriter As XmlWriter = Nothing
             Try
                 tempoElaborazione = DateTime.Now
                 maXSLTArgument.Name = "oggi"
@@ -297,7 +300,7 @@ Partial Public Class GestUniEMensIndiv
                 maXSLTArgument.Value = m_VersCtrl
                 args.AddParam(maXSLTArgument.Name, "", maXSLTArgument.Value)
 
-                Dim lWriter As XmlWriter = New XmlTextWriter(FilesManager.File_LOGPath, System.Text.Encoding.UTF8)
+                lWriter = New XmlTextWriter(FilesManager.File_LOGPath, System.Text.Encoding.UTF8)
                 m_TR = New Validatore.New2005.Transform(IIf(m_IsEMens, FilesManager.File_XSLTEMensPath, FilesManager.File_XSLTUniemensPath))
 
                 If Not IsNothing(m_TR) Then
@@ -310,6 +313,8 @@ Partial Public Class GestUniEMensIndiv
 
                         esito = PresentiErrori(FilesManager.File_LOGPath)
 
+                    Else
+                        esito = 4
                     End If
                 End If
 
@@ -321,6 +326,9 @@ Partial Public Class GestUniEMensIndiv
                 esito = 4
                 Call ErrorHandler.Handler.Raise(True, Err.Number, "ControlliOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
             Finally
+                If lWriter IsNot Nothing Then
+                    lWriter.Close()
+                End If
                 If m_TR IsNot Nothing Then
                     m_TR.Dispose()
                 End If
@@ -511,6 +519,12 @@ Partial Public Class GestUniEMensIndiv
 
                             ' The copy to the backup folder must come before the Move, because
                             ' Move removes the zip from the work folder.
+                            If File.Exists(FilesManager.Folder_BackupPath & "\" & FilesManager.File_RicevutaSrcZipPath) Then
+                                File.Delete(FilesManager.Folder_BackupPath & "\" & FilesManager.File_RicevutaSrcZipPath)
+                            End If
+                            If File.Exists(FilesManager.Folder_OutputPath & "\" & FilesManager.File_RicevutaSrcZipPath) Then
+                                File.Delete(FilesManager.Folder_OutputPath & "\" & FilesManager.File_RicevutaSrcZipPath)
+                            End If
                             File.Copy(fileRicevutaSrcZipPath, FilesManager.Folder_BackupPath & "\" & FilesManager.File_RicevutaSrcZipPath)
                             File.Move(fileRicevutaSrcZipPath, FilesManager.Folder_OutputPath & "\" & FilesManager.File_RicevutaSrcZipPath)
 
