@@ -38,7 +38,7 @@ Partial Public Class GestUniEMensIndiv
 
     Private Sub btnMostraCC_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnMostraCC.Click
         If Me.IsEMens = False Then
-            If m_CCViewerSelectorDialog IsNot Nothing Then m_CCViewerSelectorDialog = Nothing
+            If m_CCViewerSelectorDialog IsNot Nothing Then m_CCViewerSelectorDialog.Dispose() : m_CCViewerSelectorDialog = Nothing
             ' A fresh selector each time, so the WithEvents handler follows the new instance.
             m_CCViewerSelectorDialog = New CCViewerSelector
             Me.m_CCViewerSelectorDialog.ShowDialog()
@@ -46,6 +46,7 @@ Partial Public Class GestUniEMensIndiv
             Dim cc As New CCViewer
             cc.Mode = CCViewer.ViewerMode.EMens
             cc.ShowDialog()
+            cc.Dispose()
             m_CCViewed = True
         End If
     End Sub
