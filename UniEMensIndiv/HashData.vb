@@ -58,7 +58,13 @@ Public Class HashData
     Friend Function CompareTo(ByVal collezione As String, ByVal currentHashList As WS_CC.HashInfo()) As Object
         Dim gettedHash As String, currentHash As String, replace As Boolean = True
         For currentIndex As Integer = LBound(currentHashList) To UBound(currentHashList)
-            gettedHash = Me.Collections(collezione).HashList(currentHashList(currentIndex).FileName).FileHash
+            Dim savedCollection As CollectionData = Nothing
+            If Me.Collections Is Nothing OrElse Not Me.Collections.TryGetValue(collezione, savedCollection) _
+                OrElse Not savedCollection.HashList.ContainsKey(currentHashList(currentIndex).FileName) Then
+                replace = False
+                Exit For
+            End If
+            gettedHash = savedCollection.HashList(currentHashList(currentIndex).FileName).FileHash
             currentHash = currentHashList(currentIndex).FileHash
             If String.Compare(gettedHash, currentHash) <> 0 Then
                 replace = False
