@@ -158,9 +158,11 @@ Public Class Log
 
         res = fd.ShowDialog()
         If res = Windows.Forms.DialogResult.OK Then
+            Dim xmlReader As IO.TextReader = Nothing
+            Dim xmlWriter As IO.TextWriter = Nothing
             Try
-                Dim xmlReader As IO.TextReader = New IO.StreamReader(_fileName)
-                Dim xmlWriter As IO.TextWriter = New IO.StreamWriter(fd.FileName)
+                xmlReader = New IO.StreamReader(_fileName)
+                xmlWriter = New IO.StreamWriter(fd.FileName)
                 Dim x1 As New System.Xml.Xsl.XslTransform
 
                 x1.Load(fileXsltTrans)
@@ -182,6 +184,9 @@ Public Class Log
                 MsgBox("errore n." & Err.Number & "Err.Description: " & Err.Description & _
                       "Err.Source : " & Err.Source & _
                       "Err.HelpFile : " & Err.HelpFile, MsgBoxStyle.Critical)
+            Finally
+                If xmlWriter IsNot Nothing Then xmlWriter.Close()
+                If xmlReader IsNot Nothing Then xmlReader.Close()
             End Try
 
         End If
