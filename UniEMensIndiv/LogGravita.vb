@@ -48,14 +48,15 @@ Public Class LogGravita
         XSLTArg_List.AddParam(XSLTArg.Name, "", XSLTArg.Value)
         Cursor.Current = Cursors.WaitCursor
         strURLxslt = strFileXSLT
+        Dim xrFileIn As XmlReader = Nothing
+        xtwFile = Nothing
         Try
-            Dim xrFileIn As XmlReader
             Dim xurFxslt As New XmlUrlResolver
             XSLTcontroller.Load(strURLxslt, xtsIn, xurFxslt)
             xrFileIn = Xml.XmlReader.Create(NomeFile, xrsIn)
             ' UTF-16 output replaces any report left at the same path by an earlier call.
             xtwFile = New XmlTextWriter(strFileOUT, uEncoding)
-            XSLTcontroller.Transform(xrFileIn, Nothing, xtwFile, xurFxslt)
+            XSLTcontroller.Transform(xrFileIn, XSLTArg_List, xtwFile, xurFxslt)
             xtwFile.Flush()
             xtwFile.Close()
             Me.wbLog.Navigate(strFileOUT)
@@ -80,6 +81,9 @@ Public Class LogGravita
             Display = False
             MsgBox("errore n." & Err.Number & "Err.Description: " & Err.Description & "Err.Source : " & Err.Source & "Err.HelpFile : " & Err.HelpFile, MsgBoxStyle.Critical)
             m_bContinua = False
+        Finally
+            If xtwFile IsNot Nothing Then xtwFile.Close()
+            If xrFileIn IsNot Nothing Then xrFileIn.Close()
         End Try
         PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.LVL_INFO, "Fine metodo")
     End Function
