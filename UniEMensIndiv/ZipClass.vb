@@ -25,7 +25,13 @@ Public Class ZipClass
 
         ' File.Create truncates an existing zip of the same name before any source is read.
         Dim StreamFileZip As System.IO.Stream = System.IO.File.Create(NameFileZip)
-        Dim StreamFileSrc As System.IO.FileStream = System.IO.File.OpenRead(NameFileSrc)
+        Dim StreamFileSrc As System.IO.FileStream = Nothing
+        Try
+            StreamFileSrc = System.IO.File.OpenRead(NameFileSrc)
+        Catch
+            StreamFileZip.Close()
+            Throw
+        End Try
 
         Try
             ' The entry is named with NameFileSrc as passed, directory part included. The array
@@ -58,10 +64,18 @@ Public Class ZipClass
 
         Dim k As Integer = 0
         ' All sources are opened before zipping and stay open until Finally.
-        For Each NameFile As String In NameFileSrc
-            StreamFilesSrc(k) = System.IO.File.OpenRead(NameFile)
-            k += 1
-        Next
+        Try
+            For Each NameFile As String In NameFileSrc
+                StreamFilesSrc(k) = System.IO.File.OpenRead(NameFile)
+                k += 1
+            Next
+        Catch
+            StreamFileZip.Close()
+            For Each fsOpened As System.IO.FileStream In StreamFilesSrc
+                If fsOpened IsNot Nothing Then fsOpened.Close()
+            Next
+            Throw
+        End Try
 
         Try
             Return ExecuteZip(NameFileSrc, StreamFilesSrc, StreamFileZip)
