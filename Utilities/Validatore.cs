@@ -77,13 +77,19 @@ namespace Utilities
         {
             txtwriter = writer;
 
-            // The StreamReader is kept in txtreader and closed only by Dispose, or by reader.Close
-            // if the reader owns it.
+            // The StreamReader is closed once the validation ends, so the file is not left open.
             txtreader = new StreamReader(filename);
 
             m_Nomefile = filename;
 
-            return Validazione();
+            try
+            {
+                return Validazione();
+            }
+            finally
+            {
+                txtreader.Close();
+            }
         }
 
         /// <summary>
@@ -103,9 +109,13 @@ namespace Utilities
                 // stream must be seekable.
                 streamfile.Seek(0, SeekOrigin.Begin);
                 txtreader = new StreamReader(streamfile);
+                m_Nomefile = "";
 
                 result = Validazione();
-                txtwriter.Flush();
+                if (txtwriter != null)
+                {
+                    txtwriter.Flush();
+                }
             }
             catch (Exception)
             {
@@ -263,21 +273,21 @@ namespace Utilities
                             break;
                         case "CFAzienda":
                             // Toggled on both the start and the end tag, so the flag is true only
-                            // between them. A self-closing element gives a single read and leaves
-                            // the flag inverted for the rest of the file.
-                            swCFAzienda = !swCFAzienda;
+                            // between them. A self-closing element has no end tag and leaves it as
+                            // it is.
+                            if (!reader.IsEmptyElement) swCFAzienda = !swCFAzienda;
                             break;
                         case "AnnoMeseDenuncia":
-                            swAnnoMese = !swAnnoMese;
+                            if (!reader.IsEmptyElement) swAnnoMese = !swAnnoMese;
                             break;
                         case "Matricola":
-                            swMatricola = !swMatricola;
+                            if (!reader.IsEmptyElement) swMatricola = !swMatricola;
                             break;
                         case "CFLavoratore":
-                            swCFLavoratore = !swCFLavoratore;
+                            if (!reader.IsEmptyElement) swCFLavoratore = !swCFLavoratore;
                             break;
                         case "CFCollaboratore":
-                            swCFCollaboratore = !swCFCollaboratore;
+                            if (!reader.IsEmptyElement) swCFCollaboratore = !swCFCollaboratore;
                             break;
                         // Text nodes have an empty Name. Each open flag copies the value, so the
                         // current context holds the last text read inside that element.

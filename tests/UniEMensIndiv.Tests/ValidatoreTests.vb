@@ -51,6 +51,24 @@ Public Class ValidatoreTests
     End Sub
 
     <Fact>
+    Public Sub ValidatorsGiveTheResultOfAStreamWithoutAReport()
+        For Each validate As Func(Of Stream, Boolean) In {
+                Function(s) New Validatore.New2005.Validatore(Xsd).Validate(s, Nothing),
+                Function(s) New Utilities.Validatore(Xsd).Validate(s, Nothing)}
+            Assert.True(validate(New MemoryStream(File.ReadAllBytes(Good))))
+            Assert.False(validate(New MemoryStream(File.ReadAllBytes(Bad))))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AnEmptyElementDoesNotTakeTheNextValues()
+        File.WriteAllText(Bad, "<Azienda><AnnoMeseDenuncia>2005-01</AnnoMeseDenuncia><CFAzienda/>" & vbLf & "<Importo>abc</Importo></Azienda>")
+        Dim sw As New StringWriter
+        Assert.False(New Validatore.New2005.Validatore(Xsd).Validate(Bad, New XmlTextWriter(sw)))
+        Assert.Null(XElement.Parse(sw.ToString()).Element("Errori").Element("Errore").Attribute("CFAzienda"))
+    End Sub
+
+    <Fact>
     Public Sub UtilitiesValidatoreRefusesAMissingSchema()
         Assert.ThrowsAny(Of IOException)(Function() New Utilities.Validatore(Path.Combine(Dir, "missing.xsd")))
     End Sub
