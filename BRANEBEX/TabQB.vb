@@ -169,13 +169,13 @@ Public Class TabQB
                    If dvQB.Count > 0 Then
                        ' Only the first matching row in view order is used.
                        Dim row As DataRowView = dvQB(0)
-                       sCodice = CStr(row.Item(FLD_TABDMQB_Codice)) & ""
-                       sMaskNumDip = CStr(row.Item(FLD_TABDMQB_MaskNumDip)) & ""
-                       sMaskNumGG = CStr(row.Item(FLD_TABDMQB_MaskNumGG)) & ""
-                       sMaskRetribuz = CStr(row.Item(FLD_TABDMQB_MaskRetrib)) & ""
-                       sMaskSommaAdeb = CStr(row.Item(FLD_TABDMQB_MaskSommaAdeb)) & ""
-                       sDescr = CStr(row.Item(FLD_TABDMQB_Descr)) & ""
-                       sAltraInfo = CStr(row.Item(FLD_TABDMQB_Aiuto)) & ""
+                       sCodice = row.Item(FLD_TABDMQB_Codice).ToString()
+                       sMaskNumDip = row.Item(FLD_TABDMQB_MaskNumDip).ToString()
+                       sMaskNumGG = row.Item(FLD_TABDMQB_MaskNumGG).ToString()
+                       sMaskRetribuz = row.Item(FLD_TABDMQB_MaskRetrib).ToString()
+                       sMaskSommaAdeb = row.Item(FLD_TABDMQB_MaskSommaAdeb).ToString()
+                       sDescr = row.Item(FLD_TABDMQB_Descr).ToString()
+                       sAltraInfo = row.Item(FLD_TABDMQB_Aiuto).ToString()
                        dDalQB = CDate(row.Item(FLD_TABDMQB_Dal))
                        dAlQB = CDate(row.Item(FLD_TABDMQB_Al))
                        bvQB = False
