@@ -540,10 +540,8 @@ Namespace ExtServices.CarContrEMens2
                                     ' Se la response è nulla ed è il terzo retry si potrebbe effettuare un'altra chiamata. Non ero sicuro di farlo perchè la response in quel caso è sempre nulla
                                     If Not response Is Nothing Or (response Is Nothing And callRetryProxy = maxRetry) Then doCallProxy = False
                                 Finally
-                                    If callRetryProxy = maxRetry Then
-                                        PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Ripristino proxy precedente")
-                                        WebRequest.DefaultWebProxy = defaultProxy
-                                    End If
+                                    PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Ripristino proxy precedente")
+                                    WebRequest.DefaultWebProxy = defaultProxy
                                 End Try
                             End Using
                             ' Waits only between proxy calls, not after a success or after the
