@@ -25,7 +25,7 @@ Partial Public Class GestUniEMensIndiv
 
         PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo (fileXslt={fileXslt}, daValidare={daValidare})")
 
-        Dim main_Writer As XmlWriter
+        Dim main_Writer As XmlWriter = Nothing
         Dim fileXMLpath As String
         Dim fileOutRicOk As String
 
@@ -106,6 +106,7 @@ Partial Public Class GestUniEMensIndiv
             RicevutaOK = False
             ErrorHandler.Handler.Raise(True, Err.Number, "RicevutaOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         Finally
+            If main_Writer IsNot Nothing Then main_Writer.Close()
             ' m_TR is a shared field, and every transform method replaces and disposes it.
             If m_TR IsNot Nothing Then m_TR.Dispose()
         End Try
@@ -117,7 +118,7 @@ Partial Public Class GestUniEMensIndiv
 
         PlainLogger.PlainLogger.Log(LOG_LEVEL.TRACE, $"Inizio metodo")
 
-        Dim main_Writer As XmlWriter
+        Dim main_Writer As XmlWriter = Nothing
 
         Try
 
@@ -148,6 +149,7 @@ Partial Public Class GestUniEMensIndiv
             PlainLogger.PlainLogger.Log(LOG_LEVEL.ERR, ex)
             ErrorHandler.Handler.Raise(True, Err.Number, "SbinatoreOK-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         Finally
+            If main_Writer IsNot Nothing Then main_Writer.Close()
             If m_TR IsNot Nothing Then m_TR.Dispose()
         End Try
 

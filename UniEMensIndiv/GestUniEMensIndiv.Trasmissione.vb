@@ -203,7 +203,7 @@ Partial Public Class GestUniEMensIndiv
 
         Dim argType As Validatore.XSLTArgument
         Dim Ora As Date
-        Dim xmlWriter As System.Xml.XmlWriter
+        Dim xmlWriter As System.Xml.XmlWriter = Nothing
         Dim argList As New Xsl.XsltArgumentList
 
         Dim xslFile As String = String.Empty
@@ -267,6 +267,9 @@ Partial Public Class GestUniEMensIndiv
                 Handler.Raise(True, Err.Number, "ImpostaFileOutput-->" & Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
             End Try
         Finally
+            If xmlWriter IsNot Nothing Then
+                xmlWriter.Close()
+            End If
             ' The transform is disposed whatever the outcome, including after an error is raised.
             If m_TR IsNot Nothing Then
                 m_TR.Dispose()
