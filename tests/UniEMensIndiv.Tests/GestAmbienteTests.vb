@@ -52,16 +52,16 @@ Public Class GestAmbienteTests
         End Try
     End Function
 
-    ''' <summary>
-    ''' Code run in the program's domain. Under Mono, System.Web's HttpRuntime (touched by FENVIRIO's ResolveFileUrl in
-    ''' phase 3) puts its own configuration system in place, which in a non-default AppDomain no longer reads the
-    ''' domain's configuration file: it is started here and the domain's own system put back.
-    ''' </summary>
     ''' <summary>A sample declaration of the service stand-in (stubs/ServiceStandIn/Esempi).</summary>
     Friend Shared Function Esempio(ByVal name As String, <Runtime.CompilerServices.CallerFilePath> Optional src As String = "") As String
         Return Path.GetFullPath(Path.Combine(Path.GetDirectoryName(src), "..", "..", "stubs", "ServiceStandIn", "Esempi", name))
     End Function
 
+    ''' <summary>
+    ''' Code run in the program's domain. Under Mono, System.Web's HttpRuntime (touched by FENVIRIO's ResolveFileUrl in
+    ''' phase 3) puts its own configuration system in place, which in a non-default AppDomain no longer reads the
+    ''' domain's configuration file: it is started here and the domain's own system put back.
+    ''' </summary>
     Public MustInherit Class ProgramRunner
         Inherits MarshalByRefObject
         Protected Sub New()
