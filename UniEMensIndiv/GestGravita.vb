@@ -1168,7 +1168,7 @@ Public Class GestGravita
         ' at index 0 and 1 advance and the press at index 2 saves.
         If m_IdFile = m_ArrayList.Count - 1 Then
 
-            ' On success this disposes the form, which closes the dialog.
+            ' On success this closes the form, which ends the dialog.
             If SalvaForzato() Then
                 wbLog.Dispose()
                 m_Continua = 1

@@ -667,7 +667,7 @@ Partial Public Class GestUniEMensIndiv
         If bRitorno Then
             btnSaveUniEMAs.Visible = False
             ' End stops the whole application at once without raising closing events; otherwise
-            ' only this form is disposed.
+            ' only this form is closed.
             If m_bDaErroreDisplay Then
                 End
             Else

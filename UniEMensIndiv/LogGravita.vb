@@ -71,7 +71,7 @@ Public Class LogGravita
             Me.pnlBTN.Left = (Me.Width - Me.pnlBTN.Width) / 2
             Me.pnlBTN.Top = Me.wbLog.Top + Me.wbLog.Height
             Cursor.Current = Cursors.Default
-            ' Blocks until Ritorno disposes the form; Uscita ends the process and never returns
+            ' Blocks until Ritorno closes the form; Uscita ends the process and never returns
             ' here.
             Me.ShowDialog()
             Me.wbLog.Dispose()
