@@ -30,7 +30,7 @@ Public Class Log
         Dim FileXSLT_LogValidazione As String = IO.Path.Combine(FilesManager.Folder_AppPath, IIf(isEmens, "ControlliEMens\XSLT\LogVal.xslt", "Controlli\XSLT\LogVal.xslt"))
         Dim FileXSLT_LogControlli As String = IO.Path.Combine(FilesManager.Folder_AppPath, IIf(isEmens, "ControlliEMens\XSLT\LogControlli.xslt", "Controlli\XSLT\LogControlli.xslt"))
         Dim FileXSLT_LogDistinta As String = IO.Path.Combine(FilesManager.Folder_AppPath, IIf(isEmens, "ControlliEMens\XSLT\LogDistinta.xslt", "Controlli\XSLT\LogDistinta.xslt"))
-        Dim emptyXSLTArgList As New Xsl.XsltArgumentList
+        Dim xsltArgList As New Xsl.XsltArgumentList
         Dim xslX1 As New Xsl.XslCompiledTransform
 
 
@@ -50,7 +50,7 @@ Public Class Log
                 .Value = System.IO.Path.GetFileName(NomeFileZippato)
             End If
 
-            emptyXSLTArgList.AddParam(.Name, "", .Value)
+            xsltArgList.AddParam(.Name, "", .Value)
         End With
 
 
@@ -66,7 +66,7 @@ Public Class Log
                 With arg
                     .Name = "PercorsoFileXML"
                     .Value = IIf(isEmens, FilesManager.Folder_XMLLocalEMensPath, FilesManager.Folder_XMLLocalPath)
-                    emptyXSLTArgList.AddParam(.Name, "", .Value)
+                    xsltArgList.AddParam(.Name, "", .Value)
                 End With
                 Path_XSL = FileXSLT_LogDistinta
                 btnSalvaXMLVecchioFormato.Visible = oldFormat And Not isEmens
@@ -82,7 +82,7 @@ Public Class Log
                     Using xWriter As New XmlTextWriter(Path_Log, encod)
 
                         If idFase = cstFaseDistinta Then
-                            xslX1.Transform(xReader1, emptyXSLTArgList, xWriter, resolver)
+                            xslX1.Transform(xReader1, xsltArgList, xWriter, resolver)
                         Else
                             xslX1.Transform(xReader1, Nothing, xWriter, resolver)
 
