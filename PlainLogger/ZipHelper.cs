@@ -234,8 +234,8 @@ namespace PlainLogger {
                 throw new ArgumentNullException("outFilePath");
 
             // Create truncates an existing file, so no old bytes remain after the new archive.
-            using (Stream fsIn = File.Create(outFilePath)) {
-                using (ZipOutputStream zipOut = new ZipOutputStream(fsIn)) {
+            using (Stream fsOut = File.Create(outFilePath)) {
+                using (ZipOutputStream zipOut = new ZipOutputStream(fsOut)) {
 
                     FileInfo info = new FileInfo(sourceFilePath);
                     ZipEntry entry = new ZipEntry(info.Name);
