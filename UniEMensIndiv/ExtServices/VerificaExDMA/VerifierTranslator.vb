@@ -460,8 +460,8 @@ Namespace ExtServices.VerificaExDMA
                     ' line.
                     xWriter.WriteAttributeString("CCSource", New StackFrame().GetMethod().Name)
                     xWriter.WriteElementString("ErrorDescription", csMsg)
-                    For Each Err As String In CCErrMsg
-                        xWriter.WriteElementString("TechnicalErrorDescription", Err)
+                    For Each msg As String In CCErrMsg
+                        xWriter.WriteElementString("TechnicalErrorDescription", msg)
                     Next
                     xWriter.WriteEndElement()
                     xWriter.WriteEndDocument()
@@ -718,8 +718,8 @@ Namespace ExtServices.VerificaExDMA
                     xWriter.WriteStartElement("CCLog")
                     xWriter.WriteAttributeString("CCSource", New StackFrame().GetMethod().Name)
                     xWriter.WriteElementString("ErrorDescription", csMsg)
-                    For Each Err As String In CCErrMsg
-                        xWriter.WriteElementString("TechnicalErrorDescription", Err)
+                    For Each msg As String In CCErrMsg
+                        xWriter.WriteElementString("TechnicalErrorDescription", msg)
                     Next
                     xWriter.WriteEndElement()
                     xWriter.WriteEndDocument()
