@@ -484,12 +484,9 @@ namespace PlainLogger {
 
     /// <summary>
     /// Oggetto che memorizza un file in formato stream. Del file conserva il suo nome
+    /// (a plain holder pairing an entry name with its content stream; it does not dispose the stream).
     /// </summary>
     public class StreamFile {
-        /// <summary>
-        /// Plain holder pairing an entry name with its content stream; it does not dispose the
-        /// stream.
-        /// </summary>
         public string FileName { get; set; }
         public Stream Stream { get; set; }
     }
