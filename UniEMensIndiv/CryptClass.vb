@@ -29,21 +29,16 @@ Public Class CryptClass
     Public Function ExecuteCrypt(ByVal NameFileSrc As String, ByVal NameFileDest As String) As Boolean
         Dim strmInput As Stream = File.OpenRead(NameFileSrc)
         Dim strmOutput As Stream = Nothing
-        Try
-            strmOutput = File.Create(NameFileDest)
-        Catch
-            strmInput.Close()
-            Throw
-        End Try
 
         Try
+            strmOutput = File.Create(NameFileDest)
             ExecuteCrypt = ExecuteCrypt(strmInput, strmOutput)
 
         Catch
             ExecuteCrypt = False
             Err.Raise(Err.Number, Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         Finally
-            strmOutput.Close()
+            If strmOutput IsNot Nothing Then strmOutput.Close()
             strmInput.Close()
         End Try
     End Function
@@ -86,21 +81,16 @@ Public Class CryptClass
 
         Dim strmInput As Stream = File.OpenRead(NameFileSrc)
         Dim strmOutput As Stream = Nothing
-        Try
-            strmOutput = File.Create(NameFileDest)
-        Catch
-            strmInput.Close()
-            Throw
-        End Try
 
         Try
+            strmOutput = File.Create(NameFileDest)
             ExecuteDecrypt = ExecuteDecrypt(strmInput, strmOutput)
 
         Catch
             ExecuteDecrypt = False
             Err.Raise(Err.Number, Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
         Finally
-            strmOutput.Close()
+            If strmOutput IsNot Nothing Then strmOutput.Close()
             strmInput.Close()
         End Try
     End Function
@@ -193,15 +183,10 @@ Public Class CryptClass
         Dim encStream As New MemoryStream(StringToBytes(text))
         Dim cs1 As New CryptoStream(encStream, decryptor, CryptoStreamMode.Read)
 
-        Dim buff(StringToBytes(text).Length) As Byte
-        Dim total As Integer = 0
-        Dim n As Integer
+        Dim ms As New MemoryStream
         Try
             ' Read the decrypted information from the stream.
-            Do
-                n = cs1.Read(buff, total, buff.Length - total)
-                total += n
-            Loop While n > 0 AndAlso total < buff.Length
+            cs1.CopyTo(ms)
 
         Catch ex As Exception
             Err.Raise(Err.Number, Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
@@ -212,7 +197,7 @@ Public Class CryptClass
         End Try
 
         ' Return the decrypted value.
-        Return Encoding.Unicode.GetString(buff, 0, total)
+        Return Encoding.Unicode.GetString(ms.ToArray())
     End Function
 
     Private Function StringToBytes(ByVal s As String) As Byte()
@@ -291,15 +276,10 @@ Public Class CryptClass
 
         encStream = New MemoryStream(buff2)
         Dim cs2 As New CryptoStream(encStream, decryptor, CryptoStreamMode.Read)
-        Dim buff(CInt(InputStream.Length - 1)) As Byte
-        Dim total As Integer = 0
-        Dim n As Integer
+        Dim ms As New MemoryStream
         Try
             ' Read the decrypted data out of the crypto stream and write it to the memory stream.
-            Do
-                n = cs2.Read(buff, total, buff.Length - total)
-                total += n
-            Loop While n > 0 AndAlso total < buff.Length
+            cs2.CopyTo(ms)
 
         Catch ex As Exception
             Err.Raise(Err.Number, Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
@@ -308,8 +288,6 @@ Public Class CryptClass
             cs2.Close()
         End Try
 
-        Dim ms As New MemoryStream
-        ms.Write(buff, 0, total)
         ms.Flush()
         Return ms
     End Function

@@ -26,14 +26,9 @@ Public Class ZipClass
         ' File.Create truncates an existing zip of the same name before any source is read.
         Dim StreamFileZip As System.IO.Stream = System.IO.File.Create(NameFileZip)
         Dim StreamFileSrc As System.IO.FileStream = Nothing
-        Try
-            StreamFileSrc = System.IO.File.OpenRead(NameFileSrc)
-        Catch
-            StreamFileZip.Close()
-            Throw
-        End Try
 
         Try
+            StreamFileSrc = System.IO.File.OpenRead(NameFileSrc)
             ' The entry is named with NameFileSrc as passed, directory part included. The array
             ' overload keeps only the file name.
             Return ExecuteZip(NameFileSrc, StreamFileSrc, StreamFileZip)
@@ -48,7 +43,7 @@ Public Class ZipClass
 
         Finally
 
-            StreamFileSrc.Close()
+            If StreamFileSrc IsNot Nothing Then StreamFileSrc.Close()
             StreamFileZip.Close()
 
         End Try
@@ -63,21 +58,13 @@ Public Class ZipClass
         Dim StreamFilesSrc(NameFileSrc.Length - 1) As System.IO.FileStream
 
         Dim k As Integer = 0
-        ' All sources are opened before zipping and stay open until Finally.
+
         Try
+            ' All sources are opened before zipping and stay open until Finally.
             For Each NameFile As String In NameFileSrc
                 StreamFilesSrc(k) = System.IO.File.OpenRead(NameFile)
                 k += 1
             Next
-        Catch
-            StreamFileZip.Close()
-            For Each fsOpened As System.IO.FileStream In StreamFilesSrc
-                If fsOpened IsNot Nothing Then fsOpened.Close()
-            Next
-            Throw
-        End Try
-
-        Try
             Return ExecuteZip(NameFileSrc, StreamFilesSrc, StreamFileZip)
 
         Catch
@@ -91,7 +78,7 @@ Public Class ZipClass
 
             StreamFileZip.Close()
             For Each fsFile As System.IO.FileStream In StreamFilesSrc
-                fsFile.Close()
+                If fsFile IsNot Nothing Then fsFile.Close()
             Next
 
         End Try
