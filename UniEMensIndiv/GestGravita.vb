@@ -256,16 +256,11 @@ Public Class GestGravita
                 If Not IsNothing(t) Then
                     ' The same error file is the input for every key. Only the parameters change
                     ' between calls.
-                    If t.TransformXML(m_nomeFileErr, xslWriter, m) Then
-                        xslWriter.Close()
-                        xslWriter = Nothing
-                    End If
+                    t.TransformXML(m_nomeFileErr, xslWriter, m)
                 End If
             Finally
-                If xslWriter IsNot Nothing Then
-                    xslWriter.Close()
-                    xslWriter = Nothing
-                End If
+                xslWriter.Close()
+                xslWriter = Nothing
             End Try
 
             wbLog.Navigate(NomeFileLogErrori)
