@@ -167,15 +167,13 @@ Public Class ErroriListaPosPA
                     Me.List.Items.Clear()
                     Me.List.ShowItemToolTips = True
                     Dim listItems As ListViewItem
-                    For I As Integer = 0 To evarf.Errori.Length - 1
+                    For I As Integer = 0 To evarf.Errori.Length - 1 Step 2
                         listItems = New ListViewItem(evarf.Errori(I).MotivoErrore, 0)
                         listItems.ToolTipText = evarf.Errori(I).MotivoErrore
                         Me.List.Items.AddRange(New ListViewItem() {listItems})
                         ' The next entry's text is logged together with this one but is not added
                         ' to the list.
                         PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.ERRORE, String.Format("{0}: {1}", evarf.Errori(I).MotivoErrore, If(I + 1 < evarf.Errori.Length, evarf.Errori(I + 1).MotivoErrore, "")))
-
-                        I += 1
                     Next
                 End If
                 UIControlsHelper.ResizeColumns(Me.List)
