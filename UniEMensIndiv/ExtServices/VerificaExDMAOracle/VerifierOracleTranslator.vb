@@ -820,25 +820,20 @@ Namespace ExtServices.VerificaExDMAOracle
                 If Not response Is Nothing And Not response.Errori Is Nothing And response.Errori.Length > 0 Then
                     parent.Add(New XAttribute("Esito", response.Esito))
 
-                    ' Every error row is written. DataInizio and
-                    ' DataFine are never written by this method.
-                    If response.Errori IsNot Nothing Then
-                        For Each riga As WS_CC.CCRigaErrore In response.Errori
-                            Dim child As XElement = New XElement("RigaErrore")
-                            child.Add(New XElement("IdRiga", riga.IdRiga))
-                            If Not String.IsNullOrEmpty(riga.Anno) Then child.Add(New XElement("Anno", riga.Anno))
-                            If Not String.IsNullOrEmpty(riga.Mese) Then child.Add(New XElement("Mese", riga.Mese))
-                            If Not String.IsNullOrEmpty(riga.CFAzienda_DICH) Then child.Add(New XElement("CFAzienda_DICH", riga.CFAzienda_DICH))
-                            If Not String.IsNullOrEmpty(riga.PRGAZIENDA_DICH) Then child.Add(New XElement("PRGAZIENDA_DICH", riga.PRGAZIENDA_DICH))
-                            If Not String.IsNullOrEmpty(riga.CFAzienda_APP) Then child.Add(New XElement("CFAzienda_APP", riga.CFAzienda_APP))
-                            If Not String.IsNullOrEmpty(riga.PRGAZIENDA_APP) Then child.Add(New XElement("PRGAZIENDA_APP", riga.PRGAZIENDA_APP))
-                            If Not String.IsNullOrEmpty(riga.MotivoErrore) Then child.Add(New XElement("MotivoErrore", riga.MotivoErrore))
-                            parent.Add(child)
-                        Next
-                    Else
+                    ' Every error row is written. DataInizio and DataFine are never written by this
+                    ' method.
+                    For Each riga As WS_CC.CCRigaErrore In response.Errori
                         Dim child As XElement = New XElement("RigaErrore")
+                        child.Add(New XElement("IdRiga", riga.IdRiga))
+                        If Not String.IsNullOrEmpty(riga.Anno) Then child.Add(New XElement("Anno", riga.Anno))
+                        If Not String.IsNullOrEmpty(riga.Mese) Then child.Add(New XElement("Mese", riga.Mese))
+                        If Not String.IsNullOrEmpty(riga.CFAzienda_DICH) Then child.Add(New XElement("CFAzienda_DICH", riga.CFAzienda_DICH))
+                        If Not String.IsNullOrEmpty(riga.PRGAZIENDA_DICH) Then child.Add(New XElement("PRGAZIENDA_DICH", riga.PRGAZIENDA_DICH))
+                        If Not String.IsNullOrEmpty(riga.CFAzienda_APP) Then child.Add(New XElement("CFAzienda_APP", riga.CFAzienda_APP))
+                        If Not String.IsNullOrEmpty(riga.PRGAZIENDA_APP) Then child.Add(New XElement("PRGAZIENDA_APP", riga.PRGAZIENDA_APP))
+                        If Not String.IsNullOrEmpty(riga.MotivoErrore) Then child.Add(New XElement("MotivoErrore", riga.MotivoErrore))
                         parent.Add(child)
-                    End If
+                    Next
 
                     doc.Add(parent)
                     doc.Save(serviceResponsePath)
