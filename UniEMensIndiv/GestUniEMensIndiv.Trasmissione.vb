@@ -156,7 +156,7 @@ Partial Public Class GestUniEMensIndiv
 
                             Using txtReader As New StreamReader(FileToTransmitZip)
                                 'Crea un array della size dello stream Zip per salvare i dati.
-                                Dim iData(CInt(FileToTransmitZip.Length)) As Byte
+                                Dim iData(CInt(FileToTransmitZip.Length) - 1) As Byte
                                 FileToTransmitZip.Read(iData, 0, iData.Length)
                                 ' FileMode.OpenOrCreate does not truncate, so the old receipt is
                                 ' deleted first; otherwise a shorter new archive would leave stale

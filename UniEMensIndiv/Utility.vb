@@ -749,7 +749,7 @@ Public Class Utility
 
                 ' Salvataggio su file fisico
                 Dim binRaw As Byte()
-                ReDim binRaw(zip.Length)
+                ReDim binRaw(zip.Length - 1)
                 zip.Read(binRaw, 0, binRaw.Length)
                 ' The old file is deleted first because FileMode.OpenOrCreate does not truncate. A
                 ' shorter archive would otherwise leave the tail of the previous one in place.

@@ -192,6 +192,9 @@ Public Class StartAndUtilityTests
             File.Delete(f)
         Next
         Assert.DoesNotContain("nota.txt", names)
+        ' the archive ends with its end-of-central-directory record: no byte follows it
+        Dim zip As Byte() = File.ReadAllBytes(target)
+        Assert.Equal(New Byte() {&H50, &H4B, 5, 6}, zip.Skip(zip.Length - 22).Take(4).ToArray())
         File.Delete(target)
     End Sub
 End Class

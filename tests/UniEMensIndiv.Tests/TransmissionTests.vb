@@ -170,6 +170,9 @@ Public Class TransmissionTests
                 Dim made = r.Valida(input)
                 Dim uniem = made.Single(Function(f) f.Contains("output") AndAlso f.Contains("_Ricevuta_OK_"))
                 Assert.Contains(made, Function(f) f.Contains("backup") AndAlso Path.GetFileName(f) = Path.GetFileName(uniem))
+                ' the archive ends with its end-of-central-directory record: no byte follows it
+                Dim zip = File.ReadAllBytes(uniem)
+                Assert.Equal(New Byte() {&H50, &H4B, 5, 6}, zip.Skip(zip.Length - 22).Take(4).ToArray())
 
                 ' the distinta opens it: signature verified, body decrypted and decoded, LogDistinta page shown
                 Dim shown = r.Distinta(uniem, False)
