@@ -159,6 +159,7 @@ Partial Public Class GestUniEMensIndiv
             If m_VersCtrl <> "" And m_VersProt <> "" Then
                 esito = True
             Else
+                esito = False
                 messaggio = "Non è possibile procedere alla verifica della versione"
             End If
 

@@ -11,6 +11,8 @@ Public Class ProcessingTests
 
     Public Class ProcessingRunner
         Inherits GestAmbienteTests.ProgramRunner
+        ''' <summary>An element that Run removes from the fetched Index.xml before the window opens.</summary>
+        Public DropFromIndex As String
 
         ''' <summary>
         ''' Fetches the collections, opens the window on the file in Prova mode and clicks the given buttons of
@@ -22,6 +24,11 @@ Public Class ProcessingTests
             Dim ga As New GestAmbiente()
             ga.Init(Nothing)
             r("init") = ga.ComponentiInizializzati.ToString()
+            If DropFromIndex IsNot Nothing Then
+                Dim index = XDocument.Load(FilesManager.File_IndexPath)
+                index.Descendants(DropFromIndex).Remove()
+                index.Save(FilesManager.File_IndexPath)
+            End If
             Dim answers = dialogButtons.ToDictionary(Function(s) s.Split("="c)(0), Function(s) s.Split("="c)(1))
             Dim seen As New List(Of WinForms.Form)
             Dim timer As New WinForms.Timer With {.Interval = 300}
@@ -87,6 +94,16 @@ Public Class ProcessingTests
                      {r("lblProva"), r("lblValida"), r("lblControllo"), r("lblZippatura")})
         Assert.Equal("Validazione file completata con successo ", r("lblMSG"))
         Assert.Equal({"0", ""}, {r("uniem"), r("dialogs")})
+    End Sub
+
+    <Fact>
+    Public Sub AnIndexWithoutVersProtStopsAtPhase0()
+        Dim r = GestAmbienteTests.WithProgram(Function(runner As ProcessingRunner)
+                                                  runner.DropFromIndex = "VersProt"
+                                                  Return runner.Run(GestAmbienteTests.Esempio("Esempio_Valido.xml"), {"btnOK"}, {})
+                                              End Function)
+        Assert.Equal("Elaborazione terminata per presenza errori ", r("lblMSG"))
+        Assert.Equal("", r("lblControllo"))
     End Sub
 
     <Fact>
