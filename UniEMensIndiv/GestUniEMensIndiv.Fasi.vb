@@ -64,7 +64,7 @@ Partial Public Class GestUniEMensIndiv
 
         PlainLogger.PlainLogger.Log(PlainLogger.PlainLogger.LOG_LEVEL.Info, "Inizio metodo")
 
-        Dim strExtractor As New System.Xml.XPath.XPathDocument(FilesManager.File_IndexPath)
+        Dim strExtractor As New System.Xml.XPath.XPathDocument(If(m_IsEMens, FilesManager.File_IndexEMensPath, FilesManager.File_IndexPath))
 
         Dim objNavigator As System.Xml.XPath.XPathNavigator = strExtractor.CreateNavigator()
         Dim objExpression As System.Xml.XPath.XPathExpression = objNavigator.Compile("*//Versione")
