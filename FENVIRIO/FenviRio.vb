@@ -509,16 +509,17 @@ Public Class FenviRio
                             ' StringaCA is required here. A missing element throws and the whole
                             ' call fails, whereas the other builders treat a missing StringaCA as
                             ' an empty list.
-                            l = .SelectSingleNode("StringaCA").InnerText
+                            l = Replace(.SelectSingleNode("StringaCA").InnerText, ",", "")
 
 
                             If l <> "" Then
 
                                 k = 1
 
-                                ' StringaCA is read here as fixed two-character codes, not as a
-                                ' comma list. The loop runs half the trimmed length, and k walks
-                                ' the string two characters at a time.
+                                ' StringaCA is the comma list the CarContr services write. With
+                                ' the commas removed above, it is read as fixed two-character
+                                ' codes: the loop runs half the trimmed length, and k walks the
+                                ' string two characters at a time.
                                 For j As Integer = 1 To Len(Trim(l)) / 2
 
                                     a = ""

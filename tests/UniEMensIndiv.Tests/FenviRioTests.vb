@@ -1,6 +1,8 @@
+Imports System.IO
 Imports Xunit
 
-' FENVIRIO.FenviRio's code and date/week functions, as the stylesheets call them.
+' FENVIRIO.FenviRio's code and date/week functions, as the stylesheets call them, and a CC node read from CarContr.xml.
+<Collection("Programma")>
 Public Class FenviRioTests
     Private ReadOnly F As New FENVIRIO.FenviRio
 
@@ -41,5 +43,20 @@ Public Class FenviRioTests
         Assert.Equal(20050315, F.AnnoMeseGiorno("2005-03-15"))
         Assert.Equal(2005, F.AnnoDenuncia("2005-03"))
         Assert.Equal(3, F.MeseDenuncia("2005-03"))
+    End Sub
+
+    <Fact>
+    Public Sub NodoUniEMensCCGivesEachCodeOfTheCommaList()
+        ' a row of CarContr.xml as CarContrEmens writes it, StringaCA made by its UpdateCA
+        Dim carContr As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CarContr", "CarContr.xml")
+        Directory.CreateDirectory(Path.GetDirectoryName(carContr))
+        File.WriteAllText(carContr, "<NewDataSet><PosContributiva><Matricola>5501234514</Matricola><AnnoMese>2024-03</AnnoMese><CSC>11301</CSC>" &
+                          "<StringaCA>2B,5J</StringaCA><ISTAT>501</ISTAT><SedeZonale>5</SedeZonale><TipoCessazione>1</TipoCessazione></PosContributiva></NewDataSet>")
+        Try
+            Assert.Equal("<PRE>S</PRE><CSC>11301</CSC><CA>2B</CA><CA>5J</CA><ISTAT>501</ISTAT><SedeComp>5505</SedeComp>",
+                         F.NodoUniEMensCC("5501234514", "2024-03").InnerXml)
+        Finally
+            File.Delete(carContr)
+        End Try
     End Sub
 End Class
