@@ -73,6 +73,20 @@ Public Class Phase2Tests
     End Sub
 
     <Fact>
+    Public Sub EMens_UnaFusioneFallitaLasciaLiberoIlFileDiUscita()
+        File.Copy(GestAmbienteTests.Esempio("Esempio_EMens.xml"), input, True)
+        FilesManager.File_UNIEMENSInputFilePath = input
+        Dim rotto As String = Path.Combine(Path.GetTempPath(), "EMensCC_rotto.xslt")
+        File.WriteAllText(rotto, "<xsl:stylesheet")
+        Dim foglio As String = Path.Combine(ServiceStandIn.ServizioCaratteristicheContributive.CartellaDati, "Collezioni", "ControlliEMens", "XSLT", "EMensCC.xslt")
+        Dim uscita As String = FilesManager.File_CCPath
+
+        Assert.ThrowsAny(Of Exception)(Function() CarContrEMens2.CarContrEMens2Base.Create(FilesManager.File_CCErrorResponsePath, rotto).CarContrOK(input, uscita))
+        ' the next run writes the same output file
+        Assert.True(CarContrEMens2.CarContrEMens2Base.Create(FilesManager.File_CCErrorResponsePath, foglio).CarContrOK(input, uscita))
+    End Sub
+
+    <Fact>
     Public Sub PosizioneIgnota_FinisceNellElencoDiAzSenzaCC()
         Denuncia("<PosContributiva><Matricola>5501234514</Matricola></PosContributiva><PosContributiva><Matricola>55012345AB</Matricola></PosContributiva>")
         Dim uscita As String = FilesManager.File_CCPath

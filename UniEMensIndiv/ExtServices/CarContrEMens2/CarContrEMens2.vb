@@ -91,10 +91,10 @@ Namespace ExtServices.CarContrEMens2
         Private Function InserisciCarContr_Uni(ByVal nomefileCC As String, ByVal nomefileXSLTCC As String, ByVal fileValidato As String) As Boolean
             Dim _rc As Boolean
             Dim oTF As Transform = Nothing
+            Dim wX As XmlWriter = Nothing
             PlainLogger.PlainLogger.Log(LOG_LEVEL.DEBUG, $"Inizio metodo (nomefileCC={nomefileCC}, nomefileXSLTCC={nomefileXSLTCC}, fileValidato={fileValidato})")
 
             Try
-                Dim wX As XmlWriter
                 Dim sX As XmlWriterSettings = New XmlWriterSettings()
                 With sX
                     .Indent = True
@@ -125,6 +125,7 @@ Namespace ExtServices.CarContrEMens2
                 _rc = False
                 Call Handler.Raise(True, Err().Number, "InserisciCarContr_Uni-->" & Err().Source, Err().Description, Err().HelpFile, Err().HelpContext)
             Finally
+                If wX IsNot Nothing Then wX.Close()
                 If oTF IsNot Nothing Then oTF.Dispose()
             End Try
 
