@@ -70,8 +70,8 @@ namespace Utilities
         #endregion
 
         /// <summary>
-        /// Unlike the Stream overload, exceptions here, such as a missing file, reach the caller
-        /// and the writer is not flushed.
+        /// Exceptions, such as a missing file or one that is not well-formed XML, reach the caller,
+        /// as from the Stream overload; here the writer is not flushed.
         /// </summary>
         public bool Validate(string filename, ref XmlTextWriter writer)
         {
@@ -119,6 +119,7 @@ namespace Utilities
             }
             catch (Exception)
             {
+                throw;
             }
             return result;
         }
@@ -335,6 +336,7 @@ namespace Utilities
             catch (Exception)
             {
                 m_success = false;
+                throw;
             }
             finally
             {

@@ -69,6 +69,13 @@ Public Class ValidatoreTests
     End Sub
 
     <Fact>
+    Public Sub UtilitiesValidatoreRaisesAFileThatIsNotWellFormed()
+        File.WriteAllText(Bad, "<Azienda><AnnoMeseDenuncia>2005-01</Azienda>")
+        Assert.Throws(Of XmlException)(Function() New Utilities.Validatore(Xsd).Validate(Bad, New XmlTextWriter(New StringWriter)))
+        Assert.Throws(Of XmlException)(Function() New Utilities.Validatore(Xsd).Validate(New MemoryStream(File.ReadAllBytes(Bad)), New XmlTextWriter(New StringWriter)))
+    End Sub
+
+    <Fact>
     Public Sub UtilitiesValidatoreRefusesAMissingSchema()
         Assert.ThrowsAny(Of IOException)(Function() New Utilities.Validatore(Path.Combine(Dir, "missing.xsd")))
     End Sub
