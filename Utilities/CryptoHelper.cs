@@ -48,12 +48,17 @@ namespace Utilities
             if (length > int.MaxValue)
             {
                 output = new byte[4096];
+                MemoryStream all = new MemoryStream();
+                int n;
 
                 do
                 {
                     //Read 함수를 호출해야 실제 Buffer에 Data가 할당된다.
+                    n = decSource.Read(output, 0, output.Length);
+                    all.Write(output, 0, n);
                 }
-                while (decSource.Read(output, 0, output.Length) > 0);
+                while (n > 0);
+                output = all.ToArray();
             }
             else
             {
@@ -93,9 +98,10 @@ namespace Utilities
             {
                 output = new byte[4096];
 
-                while (source.Read(output, 0, output.Length) > 0)
+                int n;
+                while ((n = source.Read(output, 0, output.Length)) > 0)
                 {
-                    fromStream.Write(output, 0, output.Length);
+                    fromStream.Write(output, 0, n);
                 }
             }
             else
