@@ -60,7 +60,8 @@ Public Class GestAmbienteTests
     ''' <summary>
     ''' Code run in the program's domain. Under Mono, System.Web's HttpRuntime (touched by FENVIRIO's ResolveFileUrl in
     ''' phase 3) puts its own configuration system in place, which in a non-default AppDomain no longer reads the
-    ''' domain's configuration file: it is started here and the domain's own system put back.
+    ''' domain's configuration file: it is started here and the domain's own system put back. As the program's
+    ''' Startup does, the windows get no WinForms synchronization context.
     ''' </summary>
     Public MustInherit Class ProgramRunner
         Inherits MarshalByRefObject
@@ -70,6 +71,7 @@ Public Class GestAmbienteTests
             Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(Type.GetType("System.Web.HttpRuntime, System.Web, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a").TypeHandle)
             If own IsNot Nothing Then field.SetValue(Nothing, own)
             PlainLogger.PlainLogger.Enabled = True
+            System.Windows.Forms.WindowsFormsSynchronizationContext.AutoInstall = False
         End Sub
 
         Protected Shared Function Find(ByVal f As System.Windows.Forms.Control, ByVal name As String) As System.Windows.Forms.Control
