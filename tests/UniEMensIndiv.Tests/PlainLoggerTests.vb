@@ -3,7 +3,9 @@ Imports Xunit
 Imports PlainLogger
 Imports LOG_LEVEL = PlainLogger.PlainLogger.LOG_LEVEL
 
-' PlainLogger, ZipHelper and StreamFile.
+' PlainLogger, ZipHelper and StreamFile. In the program's collection, as Mono's AppDomain.CreateDomain fails at
+' times when another domain is created beside it.
+<Collection("Programma")>
 Public Class PlainLoggerTests
 
     <Fact>
